@@ -1,0 +1,62 @@
+Imports System.Globalization
+Imports System.Reflection
+
+Namespace Infrastructure.Library
+
+    ''' <summary>
+    ''' Copies the attributes of a data element into the like-named properties of an entity, and back.
+    ''' </summary>
+    Public Module XmlEntityMapper
+
+        Private Function FindProperty(t As Type, name As String) As PropertyInfo
+            Return t.GetProperty(name, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+        End Function
+
+        ''' <summary>Sets each writable property named by an attribute of the element.</summary>
+        Public Function Fill(Of T)(entity As T, element As XElement) As T
+            For Each a As XAttribute In element.Attributes()
+                Dim p As PropertyInfo = FindProperty(entity.GetType(), a.Name.LocalName)
+                If p Is Nothing OrElse Not p.CanWrite Then Continue For
+                p.SetValue(entity, ConvertText(a.Value, p.PropertyType), Nothing)
+            Next
+            Return entity
+        End Function
+
+        ''' <summary>Creates an entity of type T filled from the element.</summary>
+        Public Function Read(Of T As New)(element As XElement) As T
+            Return Fill(New T(), element)
+        End Function
+
+        ''' <summary>Writes the named properties of the entity as attributes of the element (Nothing removes one).</summary>
+        Public Sub Store(entity As Object, element As XElement, ParamArray names As String())
+            For Each name As String In names
+                Dim p As PropertyInfo = FindProperty(entity.GetType(), name)
+                element.SetAttributeValue(name, ToText(p.GetValue(entity, Nothing)))
+            Next
+        End Sub
+
+        Public Function ToText(value As Object) As String
+            If value Is Nothing Then Return Nothing
+            If TypeOf value Is DateTimeOffset Then Return CType(value, DateTimeOffset).ToString("o", CultureInfo.InvariantCulture)
+            If TypeOf value Is Date Then Return CDate(value).ToString("o", CultureInfo.InvariantCulture)
+            If TypeOf value Is Byte() Then Return Convert.ToBase64String(CType(value, Byte()))
+            Return Convert.ToString(value, CultureInfo.InvariantCulture)
+        End Function
+
+        Public Function ConvertText(text As String, target As Type) As Object
+            Dim t As Type = If(Nullable.GetUnderlyingType(target), target)
+            If text Is Nothing OrElse (text = "" AndAlso t IsNot GetType(String)) Then
+                Return If(t Is target AndAlso t.IsValueType, Activator.CreateInstance(t), Nothing)
+            End If
+            If t Is GetType(String) Then Return text
+            If t Is GetType(Guid) Then Return New Guid(text)
+            If t Is GetType(DateTimeOffset) Then Return DateTimeOffset.Parse(text, CultureInfo.InvariantCulture)
+            If t Is GetType(Date) Then Return Date.Parse(text, CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind)
+            If t Is GetType(Byte()) Then Return Convert.FromBase64String(text)
+            If t.IsEnum Then Return [Enum].Parse(t, text)
+            Return Convert.ChangeType(text, t, CultureInfo.InvariantCulture)
+        End Function
+
+    End Module
+
+End Namespace
