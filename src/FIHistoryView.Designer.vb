@@ -307,5 +307,21 @@ Partial Class FIHistoryView
     Friend WithEvents txtReissued As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents txtVoidCode As System.Windows.Forms.DataGridViewTextBoxColumn
     Friend WithEvents txtReissuedFINumber As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents pGrid As System.Windows.Forms.PropertyGrid
+    Friend WithEvents picBox As System.Windows.Forms.PictureBox
+    Friend WithEvents tab As System.Windows.Forms.TabControl
+    Friend WithEvents tabStatus As System.Windows.Forms.TabPage
+    Friend WithEvents lblAltName As System.Windows.Forms.Label
+    Friend WithEvents lblEAPfrmName As System.Windows.Forms.Label
+    Friend WithEvents lblEAPto As System.Windows.Forms.Label
+    Friend WithEvents lblIBID As System.Windows.Forms.Label
+    Friend WithEvents lblDOB As System.Windows.Forms.Label
+    Friend WithEvents lblSuffix As System.Windows.Forms.Label
+    Friend WithEvents lblSSN As System.Windows.Forms.Label
+    Friend WithEvents lblName As System.Windows.Forms.Label
+    Friend WithEvents lblEAPPCDt As System.Windows.Forms.Label
+    Friend WithEvents dateToBeDisplayed As System.Windows.Forms.DateTimePicker
+    Friend WithEvents cbTerminated As System.Windows.Forms.CheckBox
+    Friend WithEvents lblNote3 As System.Windows.Forms.Label
 
 End Class

@@ -17,7 +17,10 @@ Imports Microsoft.Practices.ObjectBuilder
 
 
     Private _presenter As FIHistoryViewPresenter = Nothing
-    <CreateNew()> Public WriteOnly Property Presenter() As FIHistoryViewPresenter
+    <CreateNew()> Public Property Presenter() As FIHistoryViewPresenter
+        Get
+            Return _presenter
+        End Get
         Set(ByVal value As FIHistoryViewPresenter)
             _presenter = value
             _presenter.View = Me
@@ -61,6 +64,9 @@ Imports Microsoft.Practices.ObjectBuilder
         grdFIHistory.Focus()
     End Sub
 
+    ''' <summary>
+    ''' Called by the presenter when the view becomes ready.
+    ''' </summary>
     Public Sub BindData() Implements IFIHistoryView.BindData
         Dim includeArchive As Boolean = False
         SetFiHistoryGrid(includeArchive)
@@ -179,6 +185,42 @@ Imports Microsoft.Practices.ObjectBuilder
 
     Private Sub chkIncludeArchive_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkIncludeArchive.CheckedChanged
         SetFiHistoryGrid(chkIncludeArchive.Checked)
+    End Sub
+
+#Region "Properties"
+    ''' <summary>
+    ''' Used to get the Participant data from the service
+    ''' </summary>
+    ''' <value>Instance of the Clinic Services &amp; DataModule, cClinicData class</value>
+    ''' <returns>Instance of the Clinic Services &amp; DataModule, cClinicData class</returns>
+    Private ReadOnly Property Data() As ClinicServicesDataModule.Interface.BusinessEntities.cBenefitFamily
+        Get
+            ' The Presenter must be set before this is read, or the read fails.
+            Return _presenter.Data
+        End Get
+    End Property
+
+#End Region
+
+#Region "Methods"
+    Private Sub createNewFamily(ByVal benefitFamily As ClinicServicesDataModule.Interface.BusinessEntities.cBenefitFamily)
+
+
+    End Sub
+
+    Private Sub savechanges(ByVal benefitFamily As ClinicServicesDataModule.Interface.BusinessEntities.cBenefitFamily)
+
+    End Sub
+#End Region
+
+#Region "Form Event Handlers"
+
+
+#End Region
+
+    Private Sub txtSSN_Validating(ByVal sender As Object, ByVal e As System.EventArgs)
+        If (Not Me.Data Is Nothing) Then
+        End If
     End Sub
 
 

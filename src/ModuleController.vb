@@ -182,6 +182,26 @@ Public Class ModuleController
         Me.WorkItem.SmartParts.Remove(detailPopupView)
     End Sub
 
+    ''' <summary>
+    ''' Shows the participant clicked in the Food Benefits tree in the participant detail dialog.
+    ''' </summary>
+    <EventSubscription("ParticipantDetailPopup", ThreadOption.UserInterface)> _
+    Public Sub OnParticipantDetailPopup(ByVal sender As Object, ByVal e As Infrastructure.Interface.EventArgs(Of ClinicServicesDataModule.Interface.BusinessEntities.cParticipant))
+        'new SmartPartInfo
+        Dim smartPartInfo As New DialogSmartPartInfo
+        smartPartInfo.Title = "Participant Detail"
+
+        'create detail popup and populate with the participant to show
+        Dim participantPopupView As ParticipantDetailPopup = Me.WorkItem.SmartParts.AddNew(Of ParticipantDetailPopup)()
+        participantPopupView.Participant = e.Data
+
+        'add view to window and show
+        Me.WorkItem.Workspaces("ModalWindows").Show(participantPopupView, smartPartInfo)
+
+        'remove view
+        Me.WorkItem.SmartParts.Remove(participantPopupView)
+    End Sub
+
 #End Region
 
 #Region "Register Entity Translators"
