@@ -21,7 +21,7 @@ Public Class MainForm
     Private ReadOnly _mnuOverAgeAndDeceased As New ToolStripMenuItem("Show &Over-Age and Deceased")
     Private ReadOnly _pnlContent As New Panel
     Private ReadOnly _pnlAlerts As New Panel
-    Private ReadOnly _lvwAlerts As New ListView
+    Private ReadOnly _grdAlerts As New DataGridView
     Private ReadOnly _lstMessages As New ListBox
     Private ReadOnly _stsMain As New StatusStrip
     Private ReadOnly _lblStatus As New ToolStripStatusLabel("Ready")
@@ -159,7 +159,7 @@ Public Class MainForm
 
     <EventSubscription(ClinicServiceTopics.ClearFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>
     Public Sub OnClearFoodBenefitsAlerts(ByVal sender As Object, ByVal e As System.EventArgs)
-        _lvwAlerts.Items.Clear()
+        _grdAlerts.Rows.Clear()
         _pnlAlerts.Visible = False
     End Sub
 
@@ -167,10 +167,10 @@ Public Class MainForm
     <EventSubscription(ClinicServiceTopics.ShowFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>
     Public Sub OnShowFoodBenefitsAlerts(ByVal sender As Object, ByVal e As EventArgs(Of ClientList(Of Alert)))
         OnAddFoodBenefitsAlerts(sender, e)
-        _lvwAlerts.Items.Clear()
+        _grdAlerts.Rows.Clear()
         If e.Data IsNot Nothing Then
             For Each item As Alert In e.Data
-                _lvwAlerts.Items.Add(New ListViewItem(New String() {item.Title, item.Alert}))
+                _grdAlerts.Rows.Add(item.Title, item.Alert)
             Next
         End If
         _pnlAlerts.Visible = True
@@ -183,9 +183,9 @@ Public Class MainForm
 
     <EventSubscription(ClinicServiceTopics.BringToFrontFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>
     Public Sub OnBringToFrontFoodBenefitsAlerts(ByVal sender As Object, ByVal e As System.EventArgs)
-        If _lvwAlerts.Items.Count = 0 Then Return
+        If _grdAlerts.Rows.Count = 0 Then Return
         _pnlAlerts.Visible = True
-        _lvwAlerts.EnsureVisible(0)
+        _grdAlerts.FirstDisplayedScrollingRowIndex = 0
     End Sub
 
 #End Region
@@ -219,17 +219,25 @@ Public Class MainForm
 
         Dim lblAlerts As New Label With {.Text = "Food Benefit Alerts", .Dock = DockStyle.Top, .Height = 22,
                                         .TextAlign = ContentAlignment.MiddleLeft, .Font = New Font(Font, FontStyle.Bold)}
-        _lvwAlerts.Name = "lvwAlerts"
-        _lvwAlerts.View = System.Windows.Forms.View.Details
-        _lvwAlerts.FullRowSelect = True
-        _lvwAlerts.HeaderStyle = ColumnHeaderStyle.Nonclickable
-        _lvwAlerts.Dock = DockStyle.Fill
-        _lvwAlerts.Columns.Add("Title", 110)
-        _lvwAlerts.Columns.Add("Alert", 210)
+        _grdAlerts.Name = "grdAlerts"
+        _grdAlerts.Dock = DockStyle.Fill
+        _grdAlerts.ReadOnly = True
+        _grdAlerts.AllowUserToAddRows = False
+        _grdAlerts.AllowUserToDeleteRows = False
+        _grdAlerts.RowHeadersVisible = False
+        _grdAlerts.BackgroundColor = SystemColors.Window
+        _grdAlerts.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+        _grdAlerts.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+        _grdAlerts.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+        _grdAlerts.DefaultCellStyle.WrapMode = DataGridViewTriState.True
+        _grdAlerts.Columns.Add("Title", "Title")
+        _grdAlerts.Columns.Add("Alert", "Alert")
+        _grdAlerts.Columns(0).FillWeight = 35
+        _grdAlerts.Columns(1).FillWeight = 65
         _pnlAlerts.Name = "pnlAlerts"
         _pnlAlerts.Dock = DockStyle.Right
         _pnlAlerts.Width = 330
-        _pnlAlerts.Controls.Add(_lvwAlerts)
+        _pnlAlerts.Controls.Add(_grdAlerts)
         _pnlAlerts.Controls.Add(lblAlerts)
 
         _lstMessages.Name = "lstMessages"

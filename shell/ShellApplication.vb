@@ -34,7 +34,7 @@ Public NotInheritable Class ShellApplication
         root.Services.Get(Of Global.TALMEBEX.ClinicServicesDataModule.Interface.Services.IClinicServicesDataModuleService)(True).LoadBenefitFamily(settings.FFFamilyID)
 
         Dim mainForm As New MainForm(root)
-        mainForm.Text = String.Format("Food Benefits - {0} - Family {1}", settings.StaffUser, settings.FFFamilyID)
+        mainForm.Text = String.Format("Food Benefits - {0} ({1}) - Family {2}", login.GetUserNames()(login.GetStfpID()), settings.StaffUser, settings.FFFamilyID)
         root.Workspaces.Add(mainForm.Workspace, "MainWorkspace")
         root.Workspaces.Add(New WindowWorkspace(mainForm), "ModalWindows")
         root.Items.Add(mainForm)

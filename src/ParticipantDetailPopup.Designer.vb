@@ -46,11 +46,11 @@ Partial Class ParticipantDetailPopup
         '
         'lblModifiedUser
         '
-        Me.lblModifiedUser.Location = New System.Drawing.Point(12, 316)
+        Me.lblModifiedUser.Location = New System.Drawing.Point(12, 310)
         '
         'lblModifiedDate
         '
-        Me.lblModifiedDate.Location = New System.Drawing.Point(330, 316)
+        Me.lblModifiedDate.Location = New System.Drawing.Point(330, 310)
         '
         'lblName
         '
@@ -234,7 +234,7 @@ Partial Class ParticipantDetailPopup
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(484, 340)
+        Me.ClientSize = New System.Drawing.Size(484, 350)
         Me.Controls.Add(Me.btnClose)
         Me.Controls.Add(Me.grpParticipantInformation)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None

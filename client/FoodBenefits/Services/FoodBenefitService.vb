@@ -30,7 +30,7 @@ Namespace FoodBenefits.Services
 
         Private ReadOnly _systemParameters As ISystemParameterService
         Private ReadOnly _foodRules As IFoodRuleService
-        Private ReadOnly _dataModule As IClinicServicesDataModuleService
+        Private _workItem As WorkItem
 
         Private _fiProrateAllowed As String
         Private _reissueProration As String
@@ -38,12 +38,18 @@ Namespace FoodBenefits.Services
         Private _prorateOverride As String
 
         Public Sub New(<ServiceDependency()> ByVal systemParameters As ISystemParameterService,
-                       <ServiceDependency()> ByVal foodRules As IFoodRuleService,
-                       <ServiceDependency()> ByVal dataModule As IClinicServicesDataModuleService)
+                       <ServiceDependency()> ByVal foodRules As IFoodRuleService)
             _systemParameters = systemParameters
             _foodRules = foodRules
-            _dataModule = dataModule
         End Sub
+
+        ''' <summary>The work item the service is registered in; the loaded family is taken from its data module service.</summary>
+        <ServiceDependency()>
+        Public WriteOnly Property WorkItem As WorkItem
+            Set(ByVal value As WorkItem)
+                _workItem = value
+            End Set
+        End Property
 
         Private Function Text(ByVal name As String, ByVal whenMissing As String) As String
             Dim parameter As cSystemParameter = _systemParameters.GetSystemParameter(name)
@@ -183,7 +189,7 @@ Namespace FoodBenefits.Services
         End Function
 
         Public Sub UpdateAppointmentStatus() Implements IFoodBenefitService.UpdateAppointmentStatus
-            Dim family As cBenefitFamily = _dataModule.BenefitFamily
+            Dim family As cBenefitFamily = _workItem.Services.Get(Of IClinicServicesDataModuleService)(True).BenefitFamily
             If family Is Nothing Then Return
             FoodBenefitServer.CompleteAppointments(family.ID, Date.Today)
         End Sub

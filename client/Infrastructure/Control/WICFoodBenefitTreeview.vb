@@ -203,15 +203,42 @@ Namespace Infrastructure.Control
             HideCheckBoxes(Nodes)
         End Sub
 
-        ''' <summary>Under Mono, paints the background over the check box of a node that has none.</summary>
+        ''' <summary>
+        ''' Under Mono (owner-drawn text): paints the background over the check box of a node that has
+        ''' none, then draws the node text, highlighted when selected.
+        ''' </summary>
         Protected Overrides Sub OnDrawNode(ByVal e As DrawTreeNodeEventArgs)
+            If Not _isMono Then
+                e.DrawDefault = True
+                MyBase.OnDrawNode(e)
+                Return
+            End If
+
             Dim node As TreeNode = TryCast(e.Node, TreeNode)
-            If _isMono AndAlso CheckBoxes AndAlso node IsNot Nothing AndAlso Not node.CheckBox Then
+            Dim bounds As Rectangle = e.Node.Bounds
+            If CheckBoxes AndAlso node IsNot Nothing AndAlso Not node.CheckBox Then
                 Using brush As New SolidBrush(BackColor)
-                    e.Graphics.FillRectangle(brush, e.Bounds.X - MonoCheckBoxWidth, e.Bounds.Y, MonoCheckBoxWidth, e.Bounds.Height)
+                    e.Graphics.FillRectangle(brush, bounds.X - MonoCheckBoxWidth, bounds.Y, MonoCheckBoxWidth, bounds.Height)
                 End Using
             End If
-            e.DrawDefault = True
+
+            Dim textColor As Color = If(e.Node.ForeColor.IsEmpty, ForeColor, e.Node.ForeColor)
+            If (e.State And TreeNodeStates.Selected) <> 0 AndAlso (Focused OrElse Not HideSelection) Then
+                Using brush As New SolidBrush(If(Focused, SystemColors.Highlight, SystemColors.Control))
+                    e.Graphics.FillRectangle(brush, bounds)
+                End Using
+                If Focused Then textColor = SystemColors.HighlightText
+            End If
+            Using brush As New SolidBrush(textColor), format As New StringFormat(StringFormatFlags.NoWrap)
+                format.LineAlignment = StringAlignment.Center
+                format.HotkeyPrefix = Drawing.Text.HotkeyPrefix.None
+                e.Graphics.DrawString(e.Node.Text, If(e.Node.NodeFont, Font), brush, bounds, format)
+            End Using
+            If (e.State And TreeNodeStates.Focused) <> 0 AndAlso Focused Then
+                ControlPaint.DrawFocusRectangle(e.Graphics, bounds)
+            End If
+
+            e.DrawDefault = False
             MyBase.OnDrawNode(e)
         End Sub
 

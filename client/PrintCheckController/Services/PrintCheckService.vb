@@ -29,6 +29,7 @@ Namespace PrintCheckController.Services
             If String.IsNullOrEmpty(printerName) Then Return NoPrinterMessage
 
             Try
+                If Not PrinterSettings.InstalledPrinters.Cast(Of String)().Contains(printerName, StringComparer.OrdinalIgnoreCase) Then Return PrinterNotAvailableMessage
                 Using document As New PrintDocument()
                     document.PrinterSettings.PrinterName = printerName
                     If Not document.PrinterSettings.IsValid Then Return PrinterNotAvailableMessage
@@ -50,20 +51,24 @@ Namespace PrintCheckController.Services
             Return 0
         End Function
 
-        ''' <summary>Draws one check inside the page's margins.</summary>
-        Private Shared Sub DrawCheck(ByVal g As Graphics, ByVal area As Rectangle, ByVal check As cPrintedCheck, ByVal micrLine As Boolean)
+        ''' <summary>Draws one check inside the page's margins (given in hundredths of an inch).</summary>
+        Private Shared Sub DrawCheck(ByVal g As Graphics, ByVal margins As Rectangle, ByVal check As cPrintedCheck, ByVal micrLine As Boolean)
+            ' Everything is drawn in points: text and lines then land at the same places on every
+            ' printing system (in hundredths of an inch some place text and lines differently).
+            g.PageUnit = GraphicsUnit.Point
+            Dim area As New RectangleF(margins.Left * 0.72F, margins.Top * 0.72F, margins.Width * 0.72F, margins.Height * 0.72F)
             Using titleFont As New Font(FontFamily.GenericSansSerif, 16, FontStyle.Bold),
                   textFont As New Font(FontFamily.GenericSansSerif, 10),
                   boldFont As New Font(FontFamily.GenericSansSerif, 10, FontStyle.Bold),
                   micrFont As New Font(FontFamily.GenericMonospace, 14)
                 Dim x As Single = area.Left
                 Dim y As Single = area.Top
-                Dim lineHeight As Single = textFont.GetHeight(g) + 4
+                Dim lineHeight As Single = textFont.GetHeight(g) + 3
 
                 g.DrawString("Food Instrument", titleFont, Brushes.Black, x, y)
                 Dim numberText As String = "FI # " & check.Number
                 g.DrawString(numberText, titleFont, Brushes.Black, area.Right - g.MeasureString(numberText, titleFont).Width, y)
-                y += titleFont.GetHeight(g) + 12
+                y += titleFont.GetHeight(g) + 9
 
                 g.DrawString("Participant: " & check.ParticipantName, boldFont, Brushes.Black, x, y)
                 y += lineHeight
@@ -80,25 +85,25 @@ Namespace PrintCheckController.Services
                     y += lineHeight
                 End If
 
-                y += 8
+                y += 6
                 g.DrawLine(Pens.Black, x, y, area.Right, y)
-                y += 8
+                y += 6
                 For Each item As cPrintedCheckLineItem In check.LineItems
                     g.DrawString(item.Quantity.ToString(), boldFont, Brushes.Black, x, y)
-                    g.DrawString(item.Description, textFont, Brushes.Black, x + 50, y)
+                    g.DrawString(item.Description, textFont, Brushes.Black, x + 36, y)
                     y += lineHeight
                     If item.OptionalItem IsNot Nothing Then
-                        g.DrawString("or " & item.OptionalItem.Description, textFont, Brushes.Black, x + 70, y)
+                        g.DrawString("or " & item.OptionalItem.Description, textFont, Brushes.Black, x + 50, y)
                         y += lineHeight
                     End If
                 Next
-                y += 8
+                y += 6
                 g.DrawLine(Pens.Black, x, y, area.Right, y)
                 y += lineHeight * 2
 
                 g.DrawString("Signature: ________________________________", textFont, Brushes.Black, x, y)
                 If micrLine Then
-                    Dim micrText As String = "C" & check.Number & "C  A" & check.AgencyClinicID & "A"
+                    Dim micrText As String = check.Number & "   " & check.AgencyClinicID
                     g.DrawString(micrText, micrFont, Brushes.Black, x, area.Bottom - micrFont.GetHeight(g))
                 End If
             End Using

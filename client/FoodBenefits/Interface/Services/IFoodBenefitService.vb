@@ -21,7 +21,7 @@ Namespace FoodBenefits.Interface.Services
         ''' True when the participant gets food for the period: certified on its first or last day
         ''' and not marked as receiving no food benefits.
         ''' </summary>
-        ''' <param name="alerts">Alerts explaining a refusal are added here.</param>
+        ''' <param name="alerts">The participant's alerts (these rules add none).</param>
         ''' <param name="issuanceDetail">Not used by the rules (callers pass Nothing).</param>
         Function DetermineBenefitIssuance(ByVal part As cParticipant, ByVal firstUseDt As Date, ByVal lastUseDt As Date, ByVal alerts As ClientList(Of Alert), ByVal issuanceDetail As Object) As Boolean
 
