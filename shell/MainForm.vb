@@ -21,7 +21,7 @@ Public Class MainForm
     Private ReadOnly _mnuOverAgeAndDeceased As New ToolStripMenuItem("Show &Over-Age and Deceased")
     Private ReadOnly _pnlContent As New Panel
     Private ReadOnly _pnlAlerts As New Panel
-    Private ReadOnly _grdAlerts As New DataGridView
+    Private ReadOnly _txtAlerts As New TextBox
     Private ReadOnly _lstMessages As New ListBox
     Private ReadOnly _stsMain As New StatusStrip
     Private ReadOnly _lblStatus As New ToolStripStatusLabel("Ready")
@@ -81,12 +81,14 @@ Public Class MainForm
 
     ''' <summary>Leaves the current area and opens the Food Benefits view.</summary>
     Public Sub OpenFoodBenefits()
+        ClearMessages()
         RaiseEvent ChangingCSUIArea(Me, New EventArgs(Of String, Boolean)("Food Benefits", True))
         RaiseEvent FoodBenefitsSelected(Me, System.EventArgs.Empty)
     End Sub
 
     ''' <summary>Leaves the current area and opens the FI History view.</summary>
     Public Sub OpenFIHistory()
+        ClearMessages()
         RaiseEvent ChangingCSUIArea(Me, New EventArgs(Of String, Boolean)("FI History", True))
         RaiseEvent FIHistorySelected(Me, System.EventArgs.Empty)
     End Sub
@@ -116,6 +118,13 @@ Public Class MainForm
         RaiseEvent CloseYourView(Me, New EventArgs(Of Boolean)(True))
         RaiseEvent CloseYourCSView(Me, System.EventArgs.Empty)
         If _workspace.ActiveView IsNot Nothing Then _workspace.Close(_workspace.ActiveView)
+        ClearMessages()
+    End Sub
+
+    ''' <summary>The screen messages belong to the view that leaves.</summary>
+    Private Sub ClearMessages()
+        _lstMessages.Items.Clear()
+        _lstMessages.Visible = False
     End Sub
 
 #End Region
@@ -159,20 +168,21 @@ Public Class MainForm
 
     <EventSubscription(ClinicServiceTopics.ClearFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>
     Public Sub OnClearFoodBenefitsAlerts(ByVal sender As Object, ByVal e As System.EventArgs)
-        _grdAlerts.Rows.Clear()
+        _txtAlerts.Clear()
         _pnlAlerts.Visible = False
     End Sub
 
-    ''' <summary>Lists the alerts (title and text) and shows the panel.</summary>
+    ''' <summary>Lists the alerts (each title over its text) and shows the panel.</summary>
     <EventSubscription(ClinicServiceTopics.ShowFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>
     Public Sub OnShowFoodBenefitsAlerts(ByVal sender As Object, ByVal e As EventArgs(Of ClientList(Of Alert)))
         OnAddFoodBenefitsAlerts(sender, e)
-        _grdAlerts.Rows.Clear()
+        Dim lines As New System.Text.StringBuilder
         If e.Data IsNot Nothing Then
             For Each item As Alert In e.Data
-                _grdAlerts.Rows.Add(item.Title, item.Alert)
+                lines.AppendLine(item.Title).AppendLine(item.Alert).AppendLine()
             Next
         End If
+        _txtAlerts.Text = lines.ToString()
         _pnlAlerts.Visible = True
     End Sub
 
@@ -183,9 +193,10 @@ Public Class MainForm
 
     <EventSubscription(ClinicServiceTopics.BringToFrontFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>
     Public Sub OnBringToFrontFoodBenefitsAlerts(ByVal sender As Object, ByVal e As System.EventArgs)
-        If _grdAlerts.Rows.Count = 0 Then Return
+        If _txtAlerts.TextLength = 0 Then Return
         _pnlAlerts.Visible = True
-        _grdAlerts.FirstDisplayedScrollingRowIndex = 0
+        _txtAlerts.Select(0, 0)
+        _txtAlerts.ScrollToCaret()
     End Sub
 
 #End Region
@@ -219,25 +230,17 @@ Public Class MainForm
 
         Dim lblAlerts As New Label With {.Text = "Food Benefit Alerts", .Dock = DockStyle.Top, .Height = 22,
                                         .TextAlign = ContentAlignment.MiddleLeft, .Font = New Font(Font, FontStyle.Bold)}
-        _grdAlerts.Name = "grdAlerts"
-        _grdAlerts.Dock = DockStyle.Fill
-        _grdAlerts.ReadOnly = True
-        _grdAlerts.AllowUserToAddRows = False
-        _grdAlerts.AllowUserToDeleteRows = False
-        _grdAlerts.RowHeadersVisible = False
-        _grdAlerts.BackgroundColor = SystemColors.Window
-        _grdAlerts.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-        _grdAlerts.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
-        _grdAlerts.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
-        _grdAlerts.DefaultCellStyle.WrapMode = DataGridViewTriState.True
-        _grdAlerts.Columns.Add("Title", "Title")
-        _grdAlerts.Columns.Add("Alert", "Alert")
-        _grdAlerts.Columns(0).FillWeight = 35
-        _grdAlerts.Columns(1).FillWeight = 65
+        _txtAlerts.Name = "txtAlerts"
+        _txtAlerts.Dock = DockStyle.Fill
+        _txtAlerts.Multiline = True
+        _txtAlerts.ReadOnly = True
+        _txtAlerts.WordWrap = True
+        _txtAlerts.ScrollBars = ScrollBars.Vertical
+        _txtAlerts.BackColor = SystemColors.Window
         _pnlAlerts.Name = "pnlAlerts"
         _pnlAlerts.Dock = DockStyle.Right
         _pnlAlerts.Width = 330
-        _pnlAlerts.Controls.Add(_grdAlerts)
+        _pnlAlerts.Controls.Add(_txtAlerts)
         _pnlAlerts.Controls.Add(lblAlerts)
 
         _lstMessages.Name = "lstMessages"

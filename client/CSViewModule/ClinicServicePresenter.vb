@@ -52,7 +52,7 @@ Namespace CSViewModule
         ''' </summary>
         <EventSubscription(ClinicServiceTopics.ChangingCSUIArea, Thread:=ThreadOption.UserInterface)>
         Public Sub ChangingCSUIAreaRequested(ByVal sender As Object, ByVal e As EventArgs(Of String, Boolean))
-            If Not _closed Then OnChangingCSUIArea(sender, e)
+            OnChangingCSUIArea(sender, e)
         End Sub
 
         ''' <summary>
@@ -60,7 +60,7 @@ Namespace CSViewModule
         ''' </summary>
         <EventSubscription(ClinicServiceTopics.Save, Thread:=ThreadOption.UserInterface)>
         Public Sub SaveRequested(ByVal sender As Object, ByVal e As System.EventArgs)
-            If Not _closed Then Save()
+            Save()
         End Sub
 
         ''' <summary>
@@ -69,7 +69,6 @@ Namespace CSViewModule
         ''' </summary>
         <EventSubscription(ClinicServiceTopics.RefreshFamily, Thread:=ThreadOption.UserInterface)>
         Public Sub RefreshFamilyRequested(ByVal sender As Object, ByVal e As System.EventArgs)
-            If _closed Then Return
             Dim service As IClinicServicesDataModuleService = DataModuleService
             If service.BenefitFamily IsNot Nothing Then
                 service.LoadBenefitFamily(service.BenefitFamily.FFFamilyID)
@@ -82,16 +81,12 @@ Namespace CSViewModule
         ''' </summary>
         <EventSubscription(ClinicServiceTopics.CloseYourCSView, Thread:=ThreadOption.UserInterface)>
         Public Sub CloseCSViewRequested(ByVal sender As Object, ByVal e As System.EventArgs)
-            If Not _closed Then OnCloseView()
+            OnCloseView()
         End Sub
 
 #End Region
 
 #Region " Overridables "
-
-        Public Overrides Sub OnViewReady()
-            MyBase.OnViewReady()
-        End Sub
 
         ''' <summary>
         ''' The user leaves this area for the area e.Data1; when e.Data2 is True the view closes.

@@ -1,0 +1,66 @@
+Imports System.IO
+Imports System.Reflection
+Imports Xunit
+Imports TALMEBEX.Shell
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the program as the shell joins it, on a fresh working copy of the shipped data, answers the
+''' message boxes it shows and runs a test's steps in the modal dialogs it opens.
+''' </summary>
+Friend NotInheritable Class ProgramRun
+    Implements IDisposable
+
+    Public ReadOnly Main As MainForm
+    Public ReadOnly WorkingCopy As String
+    ''' <summary>The texts of the message boxes shown and closed so far.</summary>
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly _dialogSteps As New List(Of KeyValuePair(Of Type, Action(Of Form)))
+    Private ReadOnly _timer As New Timer With {.Interval = 50}
+
+    Public Sub New(Optional family As Integer = 1001, Optional user As String = "supervisor", Optional printer As String = "MICR")
+        WorkingCopy = Path.Combine(Path.GetTempPath(), "talmebex-tests", Guid.NewGuid().ToString("N") & ".xml")
+        AddHandler _timer.Tick, AddressOf OnTick
+        _timer.Start()
+        Main = ShellApplication.Start(New ShellSettings With {.DataFile = "Data/TALMEBEXData.xml", .WorkingCopy = WorkingCopy,
+                                                            .StaffUser = user, .FFFamilyID = family, .MICRPrinter = printer})
+        Main.Show()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Runs the step on the next dialog of type T once it shows.</summary>
+    Public Sub OnDialog(Of T As Form)(action As Action(Of T))
+        _dialogSteps.Add(New KeyValuePair(Of Type, Action(Of Form))(GetType(T), Sub(f) action(DirectCast(f, T))))
+    End Sub
+
+    ''' <summary>The view shown in the main workspace.</summary>
+    Public Function View(Of T As Form)() As T
+        Return DirectCast(Main.Workspace.ActiveView, T)
+    End Function
+
+    Private Sub OnTick(sender As Object, e As System.EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
+                Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
+                f.Close()
+                Continue For
+            End If
+            For Each hosted As Form In f.Controls.OfType(Of Form)().ToList()
+                Dim i As Integer = _dialogSteps.FindIndex(Function(s) s.Key Is hosted.GetType())
+                If i < 0 OrElse Not hosted.Visible Then Continue For
+                Dim dialogStep As Action(Of Form) = _dialogSteps(i).Value
+                _dialogSteps.RemoveAt(i)
+                dialogStep(hosted)
+            Next
+        Next
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _timer.Stop()
+        Main.Close()
+        Main.Dispose()
+        File.Delete(WorkingCopy)
+    End Sub
+
+End Class
