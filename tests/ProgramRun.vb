@@ -39,6 +39,32 @@ Friend NotInheritable Class ProgramRun
         Return DirectCast(Main.Workspace.ActiveView, T)
     End Function
 
+    ''' <summary>Clicks a link label as a user does.</summary>
+    Public Shared Sub ClickLink(link As LinkLabel)
+        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+    End Sub
+
+    ''' <summary>The checks printed on the MICR queue since the given time: CUPS-PDF's files, waited for up to half a minute.</summary>
+    Public Shared Function PrintedChecks(since As Date, expectedFiles As Integer) As List(Of String)
+        Dim folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
+        Dim found As New List(Of String)
+        For i As Integer = 1 To 300
+            If Directory.Exists(folder) Then
+                found = Directory.GetFiles(folder, "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= since.AddSeconds(-1)).ToList()
+                If found.Count >= expectedFiles Then Exit For
+            End If
+            Threading.Thread.Sleep(100)
+        Next
+        Threading.Thread.Sleep(500)
+        Return found
+    End Function
+
+    ''' <summary>The number of pages of a PDF file.</summary>
+    Public Shared Function PageCount(pdf As String) As Integer
+        Return Text.RegularExpressions.Regex.Matches(File.ReadAllText(pdf, Text.Encoding.ASCII), "/Type\s*/Page[^s]").Count
+    End Function
+
     Private Sub OnTick(sender As Object, e As System.EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
             If f.GetType().Name = "MessageBoxForm" AndAlso f.Visible Then
