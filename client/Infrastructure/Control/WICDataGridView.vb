@@ -11,6 +11,11 @@ Namespace Infrastructure.Control
 
         Private WithEvents _addRowButton As Button
         Private WithEvents _removeRowButton As Button
+
+        ''' <summary>The grid shows the columns it is given, none generated from the data source.</summary>
+        Public Sub New()
+            AutoGenerateColumns = False
+        End Sub
         Private _rowEditing As Integer = -1
         Private _rowValid As Boolean = True
 
