@@ -132,6 +132,69 @@ Namespace Infrastructure.Control
             SelectionMode = source.SelectionMode
         End Sub
 
+        ''' <summary>
+        ''' A cell set ReadOnly = False in a read-only column can be edited (Mono's grid lets the
+        ''' column win): as on .NET, the column stops being read-only and its other cells keep theirs.
+        ''' </summary>
+        Public Overrides Function BeginEdit(ByVal selectAll As Boolean) As Boolean
+            Dim cell As DataGridViewCell = CurrentCell
+            If cell IsNot Nothing AndAlso cell.OwningColumn IsNot Nothing AndAlso cell.OwningColumn.ReadOnly AndAlso Not cell.ReadOnly Then
+                For Each row As DataGridViewRow In Rows
+                    row.Cells(cell.ColumnIndex).ReadOnly = row.Cells(cell.ColumnIndex).ReadOnly
+                Next
+                cell.OwningColumn.ReadOnly = False
+            End If
+            Return MyBase.BeginEdit(selectAll)
+        End Function
+
+        ''' <summary>A combo-box cell bound to a list shows the display text of its value (as on .NET).</summary>
+        Protected Overrides Sub OnCellFormatting(ByVal e As DataGridViewCellFormattingEventArgs)
+            MyBase.OnCellFormatting(e)
+            Dim text As Object = ComboListLookup(e.ColumnIndex, e.RowIndex, e.Value, False)
+            If text IsNot Nothing Then
+                e.Value = text
+                e.FormattingApplied = True
+            End If
+        End Sub
+
+        ''' <summary>
+        ''' A combo-box cell bound to a list stores the picked item's value, not its display text
+        ''' (Mono's cell commits the text; .NET parses it back to the value).
+        ''' </summary>
+        Protected Overrides Sub OnCellValueChanged(ByVal e As DataGridViewCellEventArgs)
+            Dim value As Object = ComboListLookup(e.ColumnIndex, e.RowIndex, Nothing, True)
+            If value IsNot Nothing Then
+                Rows(e.RowIndex).Cells(e.ColumnIndex).Value = value
+                Return
+            End If
+            MyBase.OnCellValueChanged(e)
+        End Sub
+
+        ''' <summary>
+        ''' For a combo-box cell with a DataSource, ValueMember and DisplayMember: toValue False gives
+        ''' the display text of the item whose value is value; toValue True gives the value of the
+        ''' item whose display text is the cell's value, when that is no item's value. Else Nothing.
+        ''' </summary>
+        Private Function ComboListLookup(ByVal columnIndex As Integer, ByVal rowIndex As Integer, ByVal value As Object, ByVal toValue As Boolean) As Object
+            If columnIndex < 0 OrElse rowIndex < 0 Then Return Nothing
+            Dim column As DataGridViewComboBoxColumn = TryCast(Columns(columnIndex), DataGridViewComboBoxColumn)
+            If column Is Nothing OrElse String.IsNullOrEmpty(column.ValueMember) OrElse String.IsNullOrEmpty(column.DisplayMember) Then Return Nothing
+            Dim items As IEnumerable = TryCast(column.DataSource, IEnumerable)
+            If items Is Nothing Then Return Nothing
+            If toValue Then value = Rows(rowIndex).Cells(columnIndex).Value
+            If value Is Nothing OrElse TypeOf value Is DBNull Then Return Nothing
+            Dim found As Object = Nothing
+            For Each item As Object In items
+                Dim properties As PropertyDescriptorCollection = TypeDescriptor.GetProperties(item)
+                Dim itemValue As Object = properties(column.ValueMember).GetValue(item)
+                If Object.Equals(itemValue, value) Then
+                    Return If(toValue, Nothing, properties(column.DisplayMember).GetValue(item))
+                End If
+                If toValue AndAlso found Is Nothing AndAlso Object.Equals(properties(column.DisplayMember).GetValue(item), value) Then found = itemValue
+            Next
+            Return found
+        End Function
+
         Protected Overrides Sub OnCellBeginEdit(ByVal e As DataGridViewCellCancelEventArgs)
             MyBase.OnCellBeginEdit(e)
             If Not e.Cancel Then
