@@ -19,8 +19,8 @@ Friend NotInheritable Class ProgramRun
     Private ReadOnly _dialogSteps As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly _timer As New Timer With {.Interval = 50}
 
-    Public Sub New(Optional family As Integer = 1001, Optional user As String = "supervisor", Optional printer As String = "MICR")
-        WorkingCopy = Path.Combine(Path.GetTempPath(), "talmebex-tests", Guid.NewGuid().ToString("N") & ".xml")
+    Public Sub New(Optional family As Integer = 1001, Optional user As String = "supervisor", Optional printer As String = "MICR", Optional workingCopyPath As String = Nothing)
+        WorkingCopy = If(workingCopyPath, Path.Combine(Path.GetTempPath(), "talmebex-tests", Guid.NewGuid().ToString("N") & ".xml"))
         AddHandler _timer.Tick, AddressOf OnTick
         _timer.Start()
         Main = ShellApplication.Start(New ShellSettings With {.DataFile = "Data/TALMEBEXData.xml", .WorkingCopy = WorkingCopy,
