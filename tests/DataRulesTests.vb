@@ -158,7 +158,15 @@ Public Class DataRulesTests
 
             Assert.Equal(expected, run.Main.RootWorkItem.Services.Get(Of IPrintCheckService)(True).PrintChecks(batch, True))
 
-            If expected = 0 Then Assert.Equal({checks}, ProgramRun.PrintedChecks(since, 1).Select(Function(f) ProgramRun.PageCount(f)))
+            If expected = 0 Then
+                ' Other runs may print on the queue at the same time: look through up to three new files.
+                Dim pages As New List(Of Integer)
+                For files As Integer = 1 To 3
+                    pages = ProgramRun.PrintedChecks(since, files).Select(Function(f) ProgramRun.PageCount(f)).ToList()
+                    If pages.Contains(checks) Then Exit For
+                Next
+                Assert.Contains(checks, pages)
+            End If
         End Using
     End Sub
 
