@@ -149,11 +149,10 @@ Public Class MainForm
         _lstMessages.Visible = _lstMessages.Items.Count > 0
     End Sub
 
+    ''' <summary>A failed save is shown in a box: the screen messages are replaced by the next validation.</summary>
     <EventSubscription(ClinicServiceTopics.SaveMessageAlert, Thread:=ThreadOption.UserInterface)>
     Public Sub OnSaveMessageAlert(ByVal sender As Object, ByVal e As EventArgs(Of String))
-        _lstMessages.Items.Clear()
-        _lstMessages.Items.Add(e.Data)
-        _lstMessages.Visible = True
+        MessageBox.Show(Me, e.Data, "Save Family", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     <EventSubscription(ClinicServiceTopics.AddFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>

@@ -417,7 +417,7 @@ Public Class FoodBenefitsFIView
             _autoSelectedTreeNodes = True
 
             extBase.SetRequired(lblOverrideReason, rdoOverrideProration.Checked)
-            cboOriginalReason.Enabled = rdoOverrideProration.Checked
+            cboOverrideReason.Enabled = rdoOverrideProration.Checked
             ' Index 0 is treated as no reason by validation, so each change of choice requires a
             ' reason to be picked again.
             cboOverrideReason.SelectedIndex = 0
@@ -608,7 +608,7 @@ Public Class FoodBenefitsFIView
 
     Private Sub PrintNewFIs()
         'Validate whether or not any benefits have been selected
-        If MailBoxCheckedOK() AndAlso OverrideBoxCheckedOK() AndAlso BenefitsSelectedOK() Then
+        If OverrideBoxCheckedOK() AndAlso BenefitsSelectedOK() AndAlso MailBoxCheckedOK() Then
             'Disable the print button
             btnPrint.Enabled = False
             ' Finally unlocks the mouse even when adding or reloading throws. The print button
@@ -987,7 +987,7 @@ Public Class FoodBenefitsFIView
 
         'All of the FIs are new. set default level to see.
         If allNew Then
-            cboExpandToSee.SelectedValue = FILevelToSee.FI.ToString & THREE_SPACES
+            cboExpandToSee.SelectedValue = CType(CInt(FILevelToSee.FI), String) & THREE_SPACES
         End If
 
         Return _unfinalized

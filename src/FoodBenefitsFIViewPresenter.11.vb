@@ -74,9 +74,9 @@ Partial Public Class FoodBenefitsFIViewPresenter
             diff = oddQty - evenQty
         End If
 
-        ' The limit rises only when both odd and even entries exist. Example: odd 3 and even 5
-        ' give a difference of 2, so the limit rises by 1.
-        If hasOdd And hasEven Then
+        ' The limit rises only when both odd and even entries exist and there is a limit (0 is
+        ' none). Example: odd 3 and even 5 give a difference of 2, so the limit rises by 1.
+        If hasOdd And hasEven AndAlso origLimit > 0 Then
             origLimit += (diff / 2)
         End If
 
@@ -393,7 +393,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                         ' added, so a small accumulation error does not count as exceeding.
                         ' Example: with a prior 2.999999 and a new 1, the check uses 4.00 against
                         ' a MaxUnit of 4, so it is not exceeded.
-                        If fa("MaxUnit") < RoundedQuantity + newQty Then
+                        If fa("MaxUnit") > 0 AndAlso fa("MaxUnit") < RoundedQuantity + newQty Then
                             newitem.FoodRuleAmtExceeded = True
                             fi.FoodRuleAmtExceeded = True
                             errFoodRule = True

@@ -127,11 +127,11 @@ Partial Public Class FoodBenefitsFIViewPresenter
                             Case prorationCd = 1
                                 findqueryItems.Add("SRx_ID", prx.SRx1_ID)
                                 aSRx = prx.SRx1_ID
-                                loadFFID = aSRx.Value
+                                loadFFID = aSRx.GetValueOrDefault
                             Case prorationCd = 2
                                 findqueryItems.Add("SRx_ID", prx.SRX2_ID)
                                 aSRx = prx.SRX2_ID
-                                loadFFID = aSRx.Value
+                                loadFFID = aSRx.GetValueOrDefault
                             Case Else
                                 findqueryItems.Add("SRx_ID", prx.SRx_ID)
                                 aSRx = prx.SRx_ID
@@ -142,7 +142,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                         Me.AllFoodItems.FindIntheList(findqueryItems, foundOut)
                         loadFFID = Guid.Empty
                         myfi.PackageName = prx.Name
-                        loadFFID = prx.PPro_ID
+                        loadFFID = prx.PPro_ID.GetValueOrDefault
 
                         If foundOut.Count > 0 Then
 

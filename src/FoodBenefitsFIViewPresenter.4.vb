@@ -145,7 +145,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
             'otherwise, use the last period month / year
             If fapplied > Today.Day Then
                 If Today.Month > 1 Then
-                    nfirstused = New Date(Today.Year, Today.Month - 1, fapplied)
+                    nfirstused = New Date(Today.Year, Today.Month - 1, Math.Min(fapplied, Date.DaysInMonth(Today.Year, Today.Month - 1)))
                 Else
                     nfirstused = New Date(Today.Year - 1, Today.Month + 11, fapplied)
                 End If

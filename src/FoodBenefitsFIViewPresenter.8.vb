@@ -186,10 +186,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
                 Dim fooditem2AddToFi As ClientList(Of cFIFoodItem) = New ClientList(Of cFIFoodItem)
                 For Each Fit As cFIFoodItem In issuableFoodItems
 
-                    ' The month parity filter: a trimmed "odd" code with an even month, a trimmed
-                    ' "even" code with an odd month, and any item with no code are all moved out
-                    ' of issuableFoodItems. For example, in month 3 (3 Mod 2 = 1), "odd" items
-                    ' stay issuable and "even" items move.
+                    ' The month parity filter: a trimmed "odd" code with an even month and a
+                    ' trimmed "even" code with an odd month are moved out of issuableFoodItems;
+                    ' an item with no code is issued every month. For example, in month 3
+                    ' (3 Mod 2 = 1), "odd" items stay issuable and "even" items move.
                     If String.IsNullOrEmpty(Fit.OddEvenCd) = False Then
                         If Fit.OddEvenCd.Trim.ToLower = "odd" AndAlso
                             firstUseDt.Month Mod 2 = 0 Then
@@ -198,8 +198,6 @@ Partial Public Class FoodBenefitsFIViewPresenter
                             firstUseDt.Month Mod 2 = 1) Then
                             fooditem2AddToFi.Add(Fit)
                         End If
-                    Else
-                        fooditem2AddToFi.Add(Fit)
                     End If
 
                 Next
@@ -455,7 +453,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                     newFI.FirstUseDtDate = firstUseDt.Date
                     newFI.FirstUseDtAsSaved = newFI.FirstUseDt
                     newFI.LastUseDt = lastUseDt
-                    newFI.FirstUseDtAsSaved = newFI.LastUseDt
+                    newFI.LastUseDtAsSaved = newFI.LastUseDt
                     newFI.LastUseDtDate = lastUseDt.Date
                     newFI.ExpirationDt = lastUseDt
 

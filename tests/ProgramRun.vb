@@ -19,8 +19,16 @@ Friend NotInheritable Class ProgramRun
     Private ReadOnly _dialogSteps As New List(Of KeyValuePair(Of Type, Action(Of Form)))
     Private ReadOnly _timer As New Timer With {.Interval = 50}
 
-    Public Sub New(Optional family As Integer = 1001, Optional user As String = "supervisor", Optional printer As String = "MICR")
+    ''' <param name="editData">Changes the shipped data (its root element) before the program starts.</param>
+    Public Sub New(Optional family As Integer = 1001, Optional user As String = "supervisor", Optional printer As String = "MICR",
+                   Optional editData As Action(Of XElement) = Nothing)
         WorkingCopy = Path.Combine(Path.GetTempPath(), "talmebex-tests", Guid.NewGuid().ToString("N") & ".xml")
+        If editData IsNot Nothing Then
+            Dim data As XDocument = XDocument.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "TALMEBEXData.xml"))
+            editData(data.Root)
+            Directory.CreateDirectory(Path.GetDirectoryName(WorkingCopy))
+            data.Save(WorkingCopy)
+        End If
         AddHandler _timer.Tick, AddressOf OnTick
         _timer.Start()
         Main = ShellApplication.Start(New ShellSettings With {.DataFile = "Data/TALMEBEXData.xml", .WorkingCopy = WorkingCopy,
@@ -43,6 +51,13 @@ Friend NotInheritable Class ProgramRun
     Public Shared Sub ClickLink(link As LinkLabel)
         GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance) _
             .Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+    End Sub
+
+    ''' <summary>Picks the entry of a combo box as a user does (SelectionChangeCommitted follows).</summary>
+    Public Shared Sub Choose(combo As ComboBox, index As Integer)
+        combo.SelectedIndex = index
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(combo, {System.EventArgs.Empty})
     End Sub
 
     ''' <summary>The checks printed on the MICR queue since the given time: CUPS-PDF's files, waited for up to half a minute.</summary>
