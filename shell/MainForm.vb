@@ -55,6 +55,10 @@ Public Class MainForm
     <EventPublication(ClinicServiceTopics.CloseYourCSView, PublicationScope.Global)>
     Public Event CloseYourCSView As EventHandler(Of System.EventArgs)
 
+    ''' <summary>The program closes (payload EventArgs(Of Boolean)).</summary>
+    <EventPublication("Close", PublicationScope.Global)>
+    Public Event Closing As EventHandler(Of EventArgs(Of Boolean))
+
 #End Region
 
     Public Sub New(ByVal rootWorkItem As WorkItem)
@@ -201,6 +205,11 @@ Public Class MainForm
 #End Region
 
 #Region " Window "
+
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+        RaiseEvent Closing(Me, New EventArgs(Of Boolean)(True))
+        MyBase.OnFormClosing(e)
+    End Sub
 
     Private Sub BuildWindow()
         Text = "Food Benefits"

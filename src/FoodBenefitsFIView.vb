@@ -682,7 +682,7 @@ Public Class FoodBenefitsFIView
         Dim _error As List(Of String)
         OverrideBoxCheckedOK = True
 
-        If rdoOverrideProration.Checked Then
+        If rdoOverrideProration.Checked AndAlso grpNewIssuance.Visible AndAlso grpNewIssuance.Enabled Then
             ' Index 0 counts as no reason selected.
             If cboOverrideReason.SelectedIndex <= 0 Then
                 'Must select a reason if override is selected
@@ -713,7 +713,7 @@ Public Class FoodBenefitsFIView
         Dim _mailValid As Boolean = True
         Dim _htmlWarning As Boolean = False
 
-        If rdoOverrideProration.Checked AndAlso cboOverrideReason.SelectedIndex <= 0 Then
+        If rdoOverrideProration.Checked AndAlso grpNewIssuance.Visible AndAlso grpNewIssuance.Enabled AndAlso cboOverrideReason.SelectedIndex <= 0 Then
             _overrideValid = False
             _valid = False
         End If

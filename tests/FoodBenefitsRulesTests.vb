@@ -103,7 +103,7 @@ Public Class FoodBenefitsRulesTests
     <InlineData(True, False, True, True, "9001 Override Reason is required.|9001 Mailed Reason is required.|10223 Select at least one FI for the family before printing.")>
     <InlineData(True, True, False, False, "")>
     Public Sub ValidationMessages(mailed As Boolean, mailReason As Boolean, override As Boolean, noneTicked As Boolean, messages As String)
-        Using run As New ProgramRun(1001)
+        Using run As New ProgramRun(1002)
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
             FoodBenefitsSteps.AlertPanel(run).Visible = False
@@ -114,6 +114,21 @@ Public Class FoodBenefitsRulesTests
 
             Assert.Equal(messages, String.Join("|", FoodBenefitsSteps.ScreenMessages(run)))
             If messages = "" Then Assert.True(FoodBenefitsSteps.AlertPanel(run).Visible)
+        End Using
+    End Sub
+
+    ''' <summary>Where proration is not allowed the New Issuance choice is hidden and asks for no reason.</summary>
+    <Fact>
+    Public Sub WithoutProrationNoOverrideReasonIsAsked()
+        Using run As New ProgramRun(1001, editData:=Sub(d) d.Descendants("SystemParameter").Single(Function(p) p.@Name = "FI.ProrateAllowed").@CharacterValue = "No")
+            run.Main.OpenFoodBenefits()
+            Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
+            Assert.False(view.grpNewIssuance.Visible)
+            Assert.Empty(FoodBenefitsSteps.ScreenMessages(run))
+            run.Messages.Clear()
+            view.btnPrint.PerformClick()
+            Assert.Empty(run.Messages)
+            Assert.Equal(24, FoodBenefitsSteps.PrintedFIs(run, 1001).Count)
         End Using
     End Sub
 

@@ -112,12 +112,12 @@ Public Class FoodBenefitsViewTests
 
     ''' <summary>Print refuses, and nothing is numbered or saved, for each reason the view checks.</summary>
     <Theory>
-    <InlineData("no printer", "No MICR printer is set for this workstation.")>
-    <InlineData("mailed without reason", "Mailed Reason Code is required.")>
-    <InlineData("override without reason", "Proration Override Reason is required.")>
-    <InlineData("no FI ticked", "Select at least one FI for the family before printing.")>
-    Public Sub PrintRefuses(refusal As String, message As String)
-        Using run As New ProgramRun(1001, printer:=If(refusal = "no printer", "", "MICR"))
+    <InlineData(1001, "no printer", "No MICR printer is set for this workstation.")>
+    <InlineData(1001, "mailed without reason", "Mailed Reason Code is required.")>
+    <InlineData(1002, "override without reason", "Proration Override Reason is required.")>
+    <InlineData(1001, "no FI ticked", "Select at least one FI for the family before printing.")>
+    Public Sub PrintRefuses(family As Integer, refusal As String, message As String)
+        Using run As New ProgramRun(family, printer:=If(refusal = "no printer", "", "MICR"))
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
             Select Case refusal
@@ -135,7 +135,7 @@ Public Class FoodBenefitsViewTests
             Assert.Equal(1, run.Messages.Count)
             Assert.StartsWith(message, run.Messages(0))
             Assert.Contains("New FI 1", FoodBenefitsSteps.FINodes(view).Select(Function(n) n.Text))
-            Assert.Empty(FoodBenefitsSteps.PrintedFIs(run, 1001))
+            Assert.Empty(FoodBenefitsSteps.PrintedFIs(run, family))
         End Using
     End Sub
 
@@ -156,7 +156,7 @@ Public Class FoodBenefitsViewTests
             Assert.Contains("60000-60023", signature.@UserText)
             Assert.Equal("", signature.@NoSignatureReasonCd)
             Assert.Equal("C", FoodBenefitsSteps.Appointment(run, "f1001000-0000-0000-0000-000000000000").@StatusCd)
-            Assert.Contains(ProgramRun.PrintedChecks(since, 1), Function(pdf) ProgramRun.PageCount(pdf) = 24)
+            Assert.True(FoodBenefitsSteps.ChecksPrinted(since, 24))
 
             ' The tree is reloaded: the FIs are printed and no new FI is left to print.
             Assert.Contains("FI # 60000", FoodBenefitsSteps.FINodes(view).Select(Function(n) n.Text))
@@ -350,7 +350,16 @@ Public Class FoodBenefitsViewTests
             Assert.Equal(how = "change area", TypeOf run.Main.Workspace.ActiveView Is FIHistoryView)
             ' The closed view's presenter no longer answers the shell.
             run.Main.SaveFamily()
-            Assert.Empty(run.Messages.Where(Function(m) Not m.StartsWith("Food packages")))
+            Assert.DoesNotContain(FoodBenefitsSteps.Service(run).BenefitFamily.AllParticipants.SelectMany(Function(p) p.cFIList), Function(f) f.isNew)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheProgramRemovesTheAddedFIs()
+        Using run As New ProgramRun(1001)
+            run.Main.OpenFoodBenefits()
+            run.Main.Close()
+            Assert.DoesNotContain(FoodBenefitsSteps.Service(run).BenefitFamily.AllParticipants.SelectMany(Function(p) p.cFIList), Function(f) f.isNew)
         End Using
     End Sub
 
@@ -412,6 +421,14 @@ Friend Module FoodBenefitsSteps
     ''' <summary>The saved FIs numbered by a print (the sequence starts at 60000).</summary>
     Public Function PrintedFIs(run As ProgramRun, family As Integer) As List(Of XElement)
         Return SavedFIs(run, family).Where(Function(f) CInt(f.@FI_Nr) >= 60000).ToList()
+    End Function
+
+    ''' <summary>True once the MICR queue has written a PDF of that many pages (checks) since the time given.</summary>
+    Public Function ChecksPrinted(since As Date, pages As Integer) As Boolean
+        For i As Integer = 1 To 40
+            If ProgramRun.PrintedChecks(since, 0).Any(Function(pdf) ProgramRun.PageCount(pdf) = pages) Then Return True
+        Next
+        Return False
     End Function
 
     Public Function Appointment(run As ProgramRun, familyID As String) As XElement
