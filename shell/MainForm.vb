@@ -55,6 +55,10 @@ Public Class MainForm
     <EventPublication(ClinicServiceTopics.CloseYourCSView, PublicationScope.Global)>
     Public Event CloseYourCSView As EventHandler(Of System.EventArgs)
 
+    ''' <summary>The program closes (payload EventArgs(Of Boolean)).</summary>
+    <EventPublication("Close", PublicationScope.Global)>
+    Public Event Closing As EventHandler(Of EventArgs(Of Boolean))
+
 #End Region
 
     Public Sub New(ByVal rootWorkItem As WorkItem)
@@ -149,11 +153,10 @@ Public Class MainForm
         _lstMessages.Visible = _lstMessages.Items.Count > 0
     End Sub
 
+    ''' <summary>A failed save is shown in a box: the screen messages are replaced by the next validation.</summary>
     <EventSubscription(ClinicServiceTopics.SaveMessageAlert, Thread:=ThreadOption.UserInterface)>
     Public Sub OnSaveMessageAlert(ByVal sender As Object, ByVal e As EventArgs(Of String))
-        _lstMessages.Items.Clear()
-        _lstMessages.Items.Add(e.Data)
-        _lstMessages.Visible = True
+        MessageBox.Show(Me, e.Data, "Save Family", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Sub
 
     <EventSubscription(ClinicServiceTopics.AddFoodBenefitsAlerts, Thread:=ThreadOption.UserInterface)>
@@ -202,6 +205,11 @@ Public Class MainForm
 #End Region
 
 #Region " Window "
+
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+        RaiseEvent Closing(Me, New EventArgs(Of Boolean)(True))
+        MyBase.OnFormClosing(e)
+    End Sub
 
     Private Sub BuildWindow()
         Text = "Food Benefits"
