@@ -218,6 +218,7 @@ Public Class DetailHistoryPrinterTests
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
             view.chkMailed.Checked = False
+            Dim ticked As Integer = view.treFI.CategoricalNodes(4).Cast(Of TreeNode)().Count(Function(n) n.Checked)
             Dim since As Date = Date.Now
             view.btnPrint.PerformClick()
             Application.DoEvents()
@@ -226,9 +227,9 @@ Public Class DetailHistoryPrinterTests
             Dim pages As New List(Of Integer)
             For files As Integer = 1 To 3
                 pages = ProgramRun.PrintedChecks(since, files).Select(Function(f) ProgramRun.PageCount(f)).ToList()
-                If pages.Contains(5) Then Exit For
+                If pages.Contains(ticked) Then Exit For
             Next
-            Assert.Contains(5, pages)
+            Assert.Contains(ticked, pages)
         End Using
     End Sub
 
