@@ -67,13 +67,6 @@ Public Class MainForm
         BuildWindow()
     End Sub
 
-    ''' <summary>The root WorkItem the program runs in.</summary>
-    Public ReadOnly Property RootWorkItem() As WorkItem
-        Get
-            Return _rootWorkItem
-        End Get
-    End Property
-
     ''' <summary>The workspace registered as "MainWorkspace".</summary>
     Public ReadOnly Property Workspace() As MainWorkspace
         Get

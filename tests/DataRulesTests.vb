@@ -73,7 +73,7 @@ Public Class DataRulesTests
     <Fact>
     Public Sub FINumbersAreHandedOutOnceAndNoneWhenTheSequenceIsUsedUp()
         Using run As New ProgramRun()
-            Dim numbers As IForwardFacingIDService = run.Main.RootWorkItem.Services.Get(Of IForwardFacingIDService)(True)
+            Dim numbers As IForwardFacingIDService = run.Root.Services.Get(Of IForwardFacingIDService)(True)
             Dim first As Integer = numbers.GetFINumber(3)
             Dim second As Integer = numbers.GetFINumber(2)
             Assert.Equal(60000, first)
@@ -113,12 +113,12 @@ Public Class DataRulesTests
 
         Using run As New ProgramRun()
             run.Main.OpenFoodBenefits()
-            Dim service As IClinicServicesDataModuleService = run.Main.RootWorkItem.Services.Get(Of IClinicServicesDataModuleService)(True)
+            Dim service As IClinicServicesDataModuleService = run.Root.Services.Get(Of IClinicServicesDataModuleService)(True)
             Dim fis As List(Of cFI) = service.BenefitFamily.AllParticipants.SelectMany(Function(p) p.cFIList).ToList()
             Dim newFI As cFI = fis.First(Function(f) f.isNew AndAlso f.FoodItems.Count > 1)
             newID = newFI.ID
             newItems = String.Join(",", newFI.FoodItems.Select(Function(i) i.ContainerID.ToString() & "x" & i.ItemQuantity))
-            newFI.FI_Nr = run.Main.RootWorkItem.Services.Get(Of IForwardFacingIDService)(True).GetFINumber(1).ToString()
+            newFI.FI_Nr = run.Root.Services.Get(Of IForwardFacingIDService)(True).GetFINumber(1).ToString()
             newFI.Printed = True
             fis.Single(Function(f) f.FI_Nr = "41004").MailedIn = True
             fis.Single(Function(f) f.FI_Nr = "41004").CheckMailedRsnCd = "TRAN"
@@ -135,7 +135,7 @@ Public Class DataRulesTests
 
         Using run As New ProgramRun(workingCopyPath:=kept)
             check(run, FamilyOf(run))
-            Assert.Equal(60001, run.Main.RootWorkItem.Services.Get(Of IForwardFacingIDService)(True).GetFINumber(1))
+            Assert.Equal(60001, run.Root.Services.Get(Of IForwardFacingIDService)(True).GetFINumber(1))
             run.Main.OpenFoodBenefits()
             Dim node As Infrastructure.Control.WICFoodBenefitTreeview.TreeNode = NodesOf(run.View(Of FoodBenefitsFIView)(), 4).Single(Function(n) DirectCast(n.Value, cFI).ID = newID)
             Assert.False(node.Enabled OrElse node.Checked)
@@ -156,7 +156,7 @@ Public Class DataRulesTests
             Next
             Dim since As Date = Date.Now
 
-            Assert.Equal(expected, run.Main.RootWorkItem.Services.Get(Of IPrintCheckService)(True).PrintChecks(batch, True))
+            Assert.Equal(expected, run.Root.Services.Get(Of IPrintCheckService)(True).PrintChecks(batch, True))
 
             If expected = 0 Then
                 ' Other runs may print on the queue at the same time: look through up to three new files.

@@ -392,7 +392,7 @@ Friend Module FoodBenefitsSteps
     End Function
 
     Public Function Service(run As ProgramRun) As IClinicServicesDataModuleService
-        Return run.Main.RootWorkItem.Services.Get(Of IClinicServicesDataModuleService)(True)
+        Return run.Root.Services.Get(Of IClinicServicesDataModuleService)(True)
     End Function
 
     Public Function ScreenMessages(run As ProgramRun) As List(Of String)

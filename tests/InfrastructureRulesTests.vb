@@ -19,7 +19,7 @@ Friend Module RulesSteps
     End Function
 
     Public Function FamilyOf(run As ProgramRun) As cBenefitFamily
-        Return run.Main.RootWorkItem.Services.Get(Of IClinicServicesDataModuleService)(True).BenefitFamily
+        Return run.Root.Services.Get(Of IClinicServicesDataModuleService)(True).BenefitFamily
     End Function
 
     ''' <summary>A left click on the node's check box, as the mouse gives it.</summary>
@@ -144,7 +144,7 @@ Public Class InfrastructureRulesTests
     <Fact>
     Public Sub AModalDialogBlocksUntilItClosesAndRefusesAUserCloseWhileCanCloseIsFalse()
         Using run As New ProgramRun()
-            Dim workspace As WindowWorkspace = DirectCast(run.Main.RootWorkItem.Workspaces("ModalWindows"), WindowWorkspace)
+            Dim workspace As WindowWorkspace = DirectCast(run.Root.Workspaces("ModalWindows"), WindowWorkspace)
             Dim returned As Boolean = False
             Dim log As New List(Of String)
             Dim userCloses As Action(Of ChangeMICRPrinterPopup) =

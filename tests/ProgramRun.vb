@@ -13,6 +13,8 @@ Friend NotInheritable Class ProgramRun
     Implements IDisposable
 
     Public ReadOnly Main As MainForm
+    ''' <summary>The root WorkItem the program runs in.</summary>
+    Public ReadOnly Root As Microsoft.Practices.CompositeUI.WorkItem
     Public ReadOnly WorkingCopy As String
     ''' <summary>The texts of the message boxes shown and closed so far.</summary>
     Public ReadOnly Messages As New List(Of String)
@@ -33,6 +35,7 @@ Friend NotInheritable Class ProgramRun
         _timer.Start()
         Main = ShellApplication.Start(New ShellSettings With {.DataFile = "Data/TALMEBEXData.xml", .WorkingCopy = WorkingCopy,
                                                             .StaffUser = user, .FFFamilyID = family, .MICRPrinter = printer})
+        Root = DirectCast(GetType(MainForm).GetField("_rootWorkItem", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), Microsoft.Practices.CompositeUI.WorkItem)
         Main.Show()
         Application.DoEvents()
     End Sub

@@ -14,7 +14,7 @@ Imports TALMEBEX.Services.VendorManagement.BusinessObjects
 Public Class TranslatorTests
 
     Private Shared Function TranslatorOf(run As ProgramRun) As IEntityTranslatorService
-        Return run.Main.RootWorkItem.Services.Get(Of IEntityTranslatorService)(True)
+        Return run.Root.Services.Get(Of IEntityTranslatorService)(True)
     End Function
 
     Private Shared Function Vendor() As FIVendorInfo
@@ -75,7 +75,7 @@ Public Class TranslatorTests
     Public Sub TheFIDatasetTranslatesWithItsFIsVendorsAndParticipantBothWays()
         Using run As New ProgramRun()
             Dim translator As IEntityTranslatorService = TranslatorOf(run)
-            Dim vendorManagement As IVendorManagementProxyService = run.Main.RootWorkItem.Services.Get(Of IVendorManagementProxyService)(True)
+            Dim vendorManagement As IVendorManagementProxyService = run.Root.Services.Get(Of IVendorManagementProxyService)(True)
 
             Dim redeemed As cFIDatasetEntity = translator.Translate(Of cFIDatasetEntity)(vendorManagement.GetFI(41021))
             Dim fi As cFIDatasetFI = redeemed.cFIList.Single()
@@ -156,7 +156,7 @@ Public Class TranslatorTests
             business.cSignatureImageDeletedList.Add(deleted)
 
             Dim service As SignatureCaptureDataSetEntity = translator.Translate(Of SignatureCaptureDataSetEntity)(business)
-            Assert.Equal(run.Main.RootWorkItem.Services.Get(Of ILoginService)(True).GetSessionID(), service.SessionID)
+            Assert.Equal(run.Root.Services.Get(Of ILoginService)(True).GetSessionID(), service.SessionID)
             Assert.NotEqual(Guid.Empty, service.SessionID)
             Assert.Equal({"kept"}, service.SignatureImageList.Select(Function(i) i.UserText))
             Assert.Equal({"deleted"}, service.SignatureImageDeletedList.Select(Function(i) i.UserText))

@@ -293,10 +293,6 @@ Namespace Infrastructure.Control
             Private _enabled As Boolean = True
             Private _groupForeColor As Color = Color.Empty
 
-            Public Sub New()
-                MyBase.New()
-            End Sub
-
             Public Sub New(ByVal text As String)
                 MyBase.New(text)
             End Sub

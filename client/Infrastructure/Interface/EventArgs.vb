@@ -22,9 +22,6 @@ Namespace Infrastructure.Interface
     Public Class EventArgs(Of T1, T2)
         Inherits System.EventArgs
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(data1 As T1, data2 As T2)
             Me.Data1 = data1
             Me.Data2 = data2

@@ -9,9 +9,6 @@ Namespace Infrastructure.Library.UI
     Public Class WindowWorkspace
         Implements IWorkspace
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(owner As Form)
             Me.Owner = owner
         End Sub
