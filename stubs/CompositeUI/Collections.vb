@@ -35,13 +35,6 @@ Namespace Microsoft.Practices.CompositeUI
         End Function
 
         ''' <summary>
-        ''' Registers an existing service under T.
-        ''' </summary>
-        Public Sub Add(Of T)(service As T)
-            _services.Add(GetType(T), service)
-        End Sub
-
-        ''' <summary>
         ''' Builds TImpl with injection in this work item and registers it under TService.
         ''' </summary>
         Public Function AddNew(Of TImpl, TService)() As TImpl

@@ -10,7 +10,6 @@ Namespace Infrastructure.Control
         Private _childControl As System.Windows.Forms.Control
         Private _reverse As Boolean
         Private _readOnly As Boolean
-        Private _selectedUnset As Boolean
 
         ''' <summary>True when the box drives other controls.</summary>
         Public Property ActiveControl() As Boolean
@@ -63,27 +62,14 @@ Namespace Infrastructure.Control
             End Set
         End Property
 
-        ''' <summary>
-        ''' The check as a nullable value. Nothing records "no value" and leaves the check as it is;
-        ''' it reads back as Nothing (when AllowNull) until the check changes.
-        ''' </summary>
-        Public Property Selected() As Boolean?
-            Get
-                If AllowNull AndAlso _selectedUnset Then Return Nothing
-                Return Checked
-            End Get
+        ''' <summary>The check as a nullable value; Nothing leaves the check as it is.</summary>
+        Public WriteOnly Property Selected() As Boolean?
             Set(ByVal value As Boolean?)
-                If value.HasValue Then
-                    Checked = value.Value
-                    _selectedUnset = False
-                Else
-                    _selectedUnset = True
-                End If
+                If value.HasValue Then Checked = value.Value
             End Set
         End Property
 
         Protected Overrides Sub OnCheckedChanged(ByVal e As System.EventArgs)
-            _selectedUnset = False
             UpdateChildControl()
             MyBase.OnCheckedChanged(e)
         End Sub

@@ -8,7 +8,6 @@ Namespace Infrastructure.Control
         Inherits RadioButton
 
         Private _childControl As System.Windows.Forms.Control
-        Private _selectedUnset As Boolean
 
         ''' <summary>True when Selected may read Nothing (no value given).</summary>
         Public Property CanBeNull() As Boolean
@@ -36,27 +35,14 @@ Namespace Infrastructure.Control
             End Set
         End Property
 
-        ''' <summary>
-        ''' The check as a nullable value. Nothing records "no value" and leaves the check as it is;
-        ''' it reads back as Nothing (when CanBeNull) until the check changes.
-        ''' </summary>
-        Public Property Selected() As Boolean?
-            Get
-                If CanBeNull AndAlso _selectedUnset Then Return Nothing
-                Return Checked
-            End Get
+        ''' <summary>The check as a nullable value; Nothing leaves the check as it is.</summary>
+        Public WriteOnly Property Selected() As Boolean?
             Set(ByVal value As Boolean?)
-                If value.HasValue Then
-                    Checked = value.Value
-                    _selectedUnset = False
-                Else
-                    _selectedUnset = True
-                End If
+                If value.HasValue Then Checked = value.Value
             End Set
         End Property
 
         Protected Overrides Sub OnCheckedChanged(ByVal e As System.EventArgs)
-            _selectedUnset = False
             UpdateChildControl()
             MyBase.OnCheckedChanged(e)
         End Sub
