@@ -1,9 +1,9 @@
 #!/usr/bin/env bash
-# Installs what the build, the tests and the start need from Debian's packages, starts CUPS and adds the
-# CUPS-PDF queue "MICR" that stands in for the MICR check printer.
+# Installs what the build, the tests and the start need from Debian's packages (faketime runs the tests
+# as of the data's day), starts CUPS and adds the CUPS-PDF queue "MICR" that stands in for the MICR check printer.
 set -e
 need=()
-for p in mono-complete xvfb cups cups-bsd printer-driver-cups-pdf; do
+for p in mono-complete xvfb cups cups-bsd printer-driver-cups-pdf faketime; do
   dpkg -s "$p" >/dev/null 2>&1 || need+=("$p")
 done
 if [ ${#need[@]} -gt 0 ]; then

@@ -154,19 +154,11 @@ Public Class DataRulesTests
                 check.LineItems.Add(New cPrintedCheckLineItem(i, "Milk gallon"))
                 batch.PrintedChecks.Add(check)
             Next
-            Dim since As Date = Date.Now
+            Dim before As List(Of String) = ProgramRun.PdfFiles()
 
             Assert.Equal(expected, run.Root.Services.Get(Of IPrintCheckService)(True).PrintChecks(batch, True))
 
-            If expected = 0 Then
-                ' Other runs may print on the queue at the same time: look through up to three new files.
-                Dim pages As New List(Of Integer)
-                For files As Integer = 1 To 3
-                    pages = ProgramRun.PrintedChecks(since, files).Select(Function(f) ProgramRun.PageCount(f)).ToList()
-                    If pages.Contains(checks) Then Exit For
-                Next
-                Assert.Contains(checks, pages)
-            End If
+            If expected = 0 Then Assert.True(ProgramRun.ChecksPrinted(before, checks))
         End Using
     End Sub
 

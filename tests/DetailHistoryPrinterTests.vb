@@ -219,17 +219,12 @@ Public Class DetailHistoryPrinterTests
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
             view.chkMailed.Checked = False
             Dim ticked As Integer = view.treFI.CategoricalNodes(4).Cast(Of TreeNode)().Count(Function(n) n.Checked)
-            Dim since As Date = Date.Now
+            Dim before As List(Of String) = ProgramRun.PdfFiles()
             view.btnPrint.PerformClick()
             Application.DoEvents()
 
             Assert.DoesNotContain(run.Messages, Function(m) m.Contains("MICR printer"))
-            Dim pages As New List(Of Integer)
-            For files As Integer = 1 To 3
-                pages = ProgramRun.PrintedChecks(since, files).Select(Function(f) ProgramRun.PageCount(f)).ToList()
-                If pages.Contains(ticked) Then Exit For
-            Next
-            Assert.Contains(ticked, pages)
+            Assert.True(ProgramRun.ChecksPrinted(before, ticked))
         End Using
     End Sub
 

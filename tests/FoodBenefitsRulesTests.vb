@@ -71,7 +71,6 @@ Public Class FoodBenefitsRulesTests
         Using run As New ProgramRun(1001, editData:=Edit(change))
             run.Main.OpenFoodBenefits()
             Assert.Equal(months, String.Join(" ", Issued(run, participant).Select(Function(f) f.FirstUseDtDate.Value.ToString("yyyy-MM")).Distinct().OrderBy(Function(m) m)))
-            IO.File.WriteAllText("/tmp/jobs6/alerts-" & change & ".txt", FoodBenefitsSteps.Alerts(run))
             If alert = "" Then Assert.DoesNotContain("food rule", FoodBenefitsSteps.Alerts(run)) Else Assert.Contains(alert, FoodBenefitsSteps.Alerts(run))
         End Using
     End Sub

@@ -144,7 +144,7 @@ Public Class FoodBenefitsViewTests
         Using run As New ProgramRun(1001)
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
-            Dim since As Date = Date.Now
+            Dim before As List(Of String) = ProgramRun.PdfFiles()
 
             view.btnPrint.PerformClick()
 
@@ -156,7 +156,7 @@ Public Class FoodBenefitsViewTests
             Assert.Contains("60000-60023", signature.@UserText)
             Assert.Equal("", signature.@NoSignatureReasonCd)
             Assert.Equal("C", FoodBenefitsSteps.Appointment(run, "f1001000-0000-0000-0000-000000000000").@StatusCd)
-            Assert.True(FoodBenefitsSteps.ChecksPrinted(since, 24))
+            Assert.True(ProgramRun.ChecksPrinted(before, 24))
 
             ' The tree is reloaded: the FIs are printed and no new FI is left to print.
             Assert.Contains("FI # 60000", FoodBenefitsSteps.FINodes(view).Select(Function(n) n.Text))
@@ -421,14 +421,6 @@ Friend Module FoodBenefitsSteps
     ''' <summary>The saved FIs numbered by a print (the sequence starts at 60000).</summary>
     Public Function PrintedFIs(run As ProgramRun, family As Integer) As List(Of XElement)
         Return SavedFIs(run, family).Where(Function(f) CInt(f.@FI_Nr) >= 60000).ToList()
-    End Function
-
-    ''' <summary>True once the MICR queue has written a PDF of that many pages (checks) since the time given.</summary>
-    Public Function ChecksPrinted(since As Date, pages As Integer) As Boolean
-        For i As Integer = 1 To 40
-            If ProgramRun.PrintedChecks(since, 0).Any(Function(pdf) ProgramRun.PageCount(pdf) = pages) Then Return True
-        Next
-        Return False
     End Function
 
     Public Function Appointment(run As ProgramRun, familyID As String) As XElement

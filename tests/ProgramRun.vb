@@ -63,19 +63,23 @@ Friend NotInheritable Class ProgramRun
             .Invoke(combo, {System.EventArgs.Empty})
     End Sub
 
-    ''' <summary>The checks printed on the MICR queue since the given time: CUPS-PDF's files, waited for up to half a minute.</summary>
-    Public Shared Function PrintedChecks(since As Date, expectedFiles As Integer) As List(Of String)
+    ''' <summary>The PDF files in CUPS-PDF's folder, where the MICR queue writes what it prints.</summary>
+    Public Shared Function PdfFiles() As List(Of String)
         Dim folder As String = Path.Combine(Environment.GetEnvironmentVariable("HOME"), "PDF")
-        Dim found As New List(Of String)
+        If Not Directory.Exists(folder) Then Return New List(Of String)
+        Return Directory.GetFiles(folder, "*.pdf").ToList()
+    End Function
+
+    ''' <summary>
+    ''' True once a PDF file that is not among <paramref name="before"/> holds that many pages (checks); waits up to
+    ''' half a minute. Other runs may print on the queue at the same time.
+    ''' </summary>
+    Public Shared Function ChecksPrinted(before As List(Of String), pages As Integer) As Boolean
         For i As Integer = 1 To 300
-            If Directory.Exists(folder) Then
-                found = Directory.GetFiles(folder, "*.pdf").Where(Function(f) File.GetLastWriteTime(f) >= since.AddSeconds(-1)).ToList()
-                If found.Count >= expectedFiles Then Exit For
-            End If
+            If PdfFiles().Except(before).Any(Function(pdf) PageCount(pdf) = pages) Then Return True
             Threading.Thread.Sleep(100)
         Next
-        Threading.Thread.Sleep(500)
-        Return found
+        Return False
     End Function
 
     ''' <summary>The number of pages of a PDF file.</summary>

@@ -113,7 +113,7 @@ Public Class VoidMailReprintTests
             Dim missingReason, withReason As String
             Dim printWhileMissing As Boolean = True
             Dim printWithReason As Boolean = False
-            Dim since As Date = Date.Now
+            Dim before As List(Of String) = ProgramRun.PdfFiles()
             OpenDialog(Of ReissueFIPopup)(run, view.llblReprint, Sub(p)
                 Dim g As DataGridView = p.grdFIsToReissue
                 Tick(g, RowOf(g, "41004"), p.chkReissue.Index, True)
@@ -139,13 +139,8 @@ Public Class VoidMailReprintTests
                 Assert.Null(copy.@VoidReasonCd)
                 Assert.Contains("FI # " & copy.@FI_Nr & " - Reprint of " & original, TreeTexts(view.treFI.Nodes))
             Next
-            ' Other runs may print on the queue at the same time: one of the new files holds the two copies.
-            Dim pages As New List(Of Integer)
-            For files As Integer = 1 To 3
-                pages = ProgramRun.PrintedChecks(since, files).Select(Function(pdf) ProgramRun.PageCount(pdf)).ToList()
-                If pages.Contains(2) Then Exit For
-            Next
-            Assert.Contains(2, pages)
+            ' One of the new files holds the two copies.
+            Assert.True(ProgramRun.ChecksPrinted(before, 2))
             Assert.Single(saved...<SignatureImage>, Function(s) s.@SPP_ID = ReceiptForm AndAlso s.@UserText.Contains("60000"))
         End Using
     End Sub
