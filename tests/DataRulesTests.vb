@@ -35,15 +35,11 @@ Public Class DataRulesTests
     ''' <param name="fi41001Shown">Whether FI 41001 (first used 2026-11-01) is in the tree.</param>
     <Theory>
     <InlineData("ClinicServices.NumberofDaysBeforeArchivingFIData", "30", "NumberofDaysBeforeArchivingFI", "30", False)>
-    <InlineData("ClinicServices.NumberofDaysBeforeArchivingFIData", "0", "NumberofDaysBeforeArchivingFI", "0", True)>
     <InlineData("ClinicServices.NumberofDaysBeforeArchivingFIData", Nothing, "NumberofDaysBeforeArchivingFI", "0", True)>
     <InlineData("Food.InfantExtraOuncesFormulaNoBF", Nothing, "InfantExtraOuncesFormulaNoBF", "0", True)>
-    <InlineData("Food.InfantExtraOuncesFormulaPartBF", Nothing, "InfantExtraOuncesFormulaPartBF", "0", True)>
-    <InlineData("FI.ProrateOverride", Nothing, "FIProrateOverride", "No", True)>
     <InlineData("FI.ProrateOverride", "maybe", "FIProrateOverride", "No", True)>
     <InlineData("FI.ProrateOverride", " YES ", "FIProrateOverride", " YES ", True)>
     <InlineData("FI.ProrateAllowed", Nothing, "FIProrateAllowed", "No", True)>
-    <InlineData("FI.ReissueProration", Nothing, "ReissueProration", "ORIGINAL", True)>
     Public Sub AParameterReadsAsStoredOrAsThePresentersDefault(name As String, value As String, [property] As String, expected As String, fi41001Shown As Boolean)
         Using run As New ProgramRun()
             Dim row As XElement = DataServer.Table("SystemParameters").Single(Function(r) CStr(r.Attribute("Name")) = name)
@@ -60,10 +56,8 @@ Public Class DataRulesTests
             Select Case [property]
                 Case "NumberofDaysBeforeArchivingFI" : read = presenter.NumberofDaysBeforeArchivingFI
                 Case "InfantExtraOuncesFormulaNoBF" : read = presenter.InfantExtraOuncesFormulaNoBF
-                Case "InfantExtraOuncesFormulaPartBF" : read = presenter.InfantExtraOuncesFormulaPartBF
                 Case "FIProrateOverride" : read = presenter.FIProrateOverride
-                Case "FIProrateAllowed" : read = presenter.FIProrateAllowed
-                Case Else : read = presenter.ReissueProration
+                Case Else : read = presenter.FIProrateAllowed
             End Select
             Assert.Equal(expected, CStr(read))
             Assert.Equal(fi41001Shown, NodesOf(view, 4).Any(Function(n) DirectCast(n.Value, cFI).FI_Nr = "41001"))

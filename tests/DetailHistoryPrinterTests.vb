@@ -129,9 +129,14 @@ Public Class DetailHistoryPrinterTests
         Return panel
     End Function
 
+    ''' <summary>
+    ''' Without the archive only the FIs first used within the archive days; newest first use date first,
+    ''' then the higher FI number. Include Archive adds the older ones, and an FI without a first use date
+    ''' before the others.
+    ''' </summary>
     <Fact>
     Public Sub FIHistoryShowsEachParticipantsFIsNewestFirstAndIncludeArchiveAddsTheOlderOnes()
-        Using run As New ProgramRun(1001)
+        Using run As New ProgramRun(1001, editData:=Sub(d) d.Descendants("FI").Single(Function(f) f.@FI_Nr = "41042").Attribute("FirstUseDt").Remove())
             run.Main.OpenFIHistory()
             Dim view As FIHistoryView = run.View(Of FIHistoryView)()
             Dim recent As List(Of String) = HistoryOf(view)
@@ -139,17 +144,17 @@ Public Class DetailHistoryPrinterTests
             Assert.True(view.chkIncludeArchive.Enabled)
             Assert.Equal({"Maria Elena Garcia", "Maria Elena Garcia", "Lucas Garcia", "Mateo Garcia", "Sofia Garcia"},
                          recent.Where(Function(line) Not line.StartsWith(" ")))
-            Assert.Equal({"Lucas Garcia", "  41043", "  41042", "Mateo Garcia", "  41028 of 41026", "  41027", "  41026 Reprint", "  41025",
+            Assert.Equal({"Lucas Garcia", "  41043", "Mateo Garcia", "  41028 of 41026", "  41027", "  41026 Reprint", "  41025",
                           "  41024 of 41022", "  41023", "  41022 Stolen", "  41021", "  41032", "  41031", "  41033", "Sofia Garcia"},
-                         recent.Skip(recent.IndexOf("Lucas Garcia")).Take(16))
+                         recent.Skip(recent.IndexOf("Lucas Garcia")).Take(15))
 
             view.chkIncludeArchive.Checked = True
             Application.DoEvents()
             Dim all As List(Of String) = HistoryOf(view)
 
             ' FI 41041 was first used in October 2025, more than the 365 archive days ago.
-            Assert.Equal({"Lucas Garcia", "  41043", "  41042", "  41041", "Mateo Garcia"}, all.Skip(all.IndexOf("Lucas Garcia")).Take(5))
-            Assert.Equal(recent.Count + 1, all.Count)
+            Assert.Equal({"Lucas Garcia", "  41042", "  41043", "  41041", "Mateo Garcia"}, all.Skip(all.IndexOf("Lucas Garcia")).Take(5))
+            Assert.Equal(recent.Count + 2, all.Count)
         End Using
     End Sub
 
@@ -161,33 +166,6 @@ Public Class DetailHistoryPrinterTests
 
             Assert.False(view.chkIncludeArchive.Enabled)
             Assert.Equal({"Emma Torres", "  42302 Damaged", "  42301", "  42202", "  42201"}, HistoryOf(view))
-        End Using
-    End Sub
-
-    ''' <summary>
-    ''' The history filter and order for every participant: without the archive only FIs first used
-    ''' after today less the archive days, with it all; newest first use date first, then the
-    ''' higher FI number; an FI without a first use date only with the archive, before the others.
-    ''' </summary>
-    <Fact>
-    Public Sub TheHistoryListsFilterByTheArchiveDaysAndSortNewestFirst()
-        Using run As New ProgramRun(1001)
-            run.Main.OpenFIHistory()
-            Dim presenter As FIHistoryViewPresenter = run.View(Of FIHistoryView)().Presenter
-            Dim participants As ClientList(Of cParticipant) = presenter.Data.AllParticipants
-            Dim undated As New cFI With {.FI_Nr = "49999", .Part_ID = participants(0).ID}
-            participants(0).cFIList.Add(undated)
-            Dim cutoff As Date = Date.Now.AddDays(-365)
-            Assert.Equal(365, presenter.SysParamNumOfDays)
-
-            For i As Integer = 0 To participants.Count - 1
-                Dim expected = participants(i).cFIList.Where(Function(f) f.FirstUseDt.HasValue) _
-                    .OrderByDescending(Function(f) f.FirstUseDt.Value.Date).ThenByDescending(Function(f) f.FI_Nr).ToList()
-                Assert.Equal(expected.Where(Function(f) f.FirstUseDt.Value > cutoff), presenter.GetFIList(False, i))
-                If i = 0 Then expected.Insert(0, undated)
-                Assert.Equal(expected, presenter.GetFIList(True, i))
-            Next
-            Assert.Contains(participants.SelectMany(Function(p) p.cFIList), Function(f) f.FirstUseDt.HasValue AndAlso f.FirstUseDt.Value <= cutoff)
         End Using
     End Sub
 

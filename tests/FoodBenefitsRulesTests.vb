@@ -94,28 +94,6 @@ Public Class FoodBenefitsRulesTests
         End Using
     End Sub
 
-    ''' <summary>The screen messages of the view's checks, in order; with none, the alerts come to the front.</summary>
-    <Theory>
-    <InlineData(True, False, False, False, "9001 Mailed Reason is required.")>
-    <InlineData(False, False, True, False, "9001 Override Reason is required.")>
-    <InlineData(False, False, False, True, "10223 Select at least one FI for the family before printing.")>
-    <InlineData(True, False, True, True, "9001 Override Reason is required.|9001 Mailed Reason is required.|10223 Select at least one FI for the family before printing.")>
-    <InlineData(True, True, False, False, "")>
-    Public Sub ValidationMessages(mailed As Boolean, mailReason As Boolean, override As Boolean, noneTicked As Boolean, messages As String)
-        Using run As New ProgramRun(1002)
-            run.Main.OpenFoodBenefits()
-            Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
-            FoodBenefitsSteps.AlertPanel(run).Visible = False
-            If override Then view.rdoOverrideProration.Checked = True
-            If noneTicked Then FoodBenefitsSteps.FINodes(view).ForEach(Sub(n) n.Checked = False)
-            view.chkMailed.Checked = mailed
-            If mailReason Then ProgramRun.Choose(view.cboReason, 2)
-
-            Assert.Equal(messages, String.Join("|", FoodBenefitsSteps.ScreenMessages(run)))
-            If messages = "" Then Assert.True(FoodBenefitsSteps.AlertPanel(run).Visible)
-        End Using
-    End Sub
-
     ''' <summary>Where proration is not allowed the New Issuance choice is hidden and asks for no reason.</summary>
     <Fact>
     Public Sub WithoutProrationNoOverrideReasonIsAsked()

@@ -91,6 +91,7 @@ Public Class FoodBenefitsViewTests
             Assert.All(fiNodes, Sub(n) Assert.True(n.Parent.IsExpanded AndAlso Not n.IsExpanded))
             view.cboExpandToSee.SelectedIndex = 3
             Assert.All(fiNodes, Sub(n) Assert.True(n.Parent.Parent.IsExpanded AndAlso Not n.Parent.IsExpanded))
+            Assert.Null(view.treFI.SelectedNode)
 
             Dim first As FINode = fiNodes.First(Function(n) n.Checked)
             first.Checked = False
@@ -110,24 +111,34 @@ Public Class FoodBenefitsViewTests
         End Using
     End Sub
 
-    ''' <summary>Print refuses, and nothing is numbered or saved, for each reason the view checks.</summary>
+    ''' <summary>
+    ''' Print refuses, and nothing is numbered or saved, for each reason the view checks. The checks show
+    ''' their screen messages as the choices change; with none, the alerts come to the front.
+    ''' </summary>
     <Theory>
-    <InlineData(1001, "no printer", "No MICR printer is set for this workstation.")>
-    <InlineData(1001, "mailed without reason", "Mailed Reason Code is required.")>
-    <InlineData(1002, "override without reason", "Proration Override Reason is required.")>
-    <InlineData(1001, "no FI ticked", "Select at least one FI for the family before printing.")>
-    Public Sub PrintRefuses(family As Integer, refusal As String, message As String)
+    <InlineData(1001, "no printer", "No MICR printer is set for this workstation.", "")>
+    <InlineData(1001, "mailed without reason", "Mailed Reason Code is required.", "9001 Mailed Reason is required.")>
+    <InlineData(1002, "override without reason", "Proration Override Reason is required.", "9001 Override Reason is required.")>
+    <InlineData(1001, "no FI ticked", "Select at least one FI for the family before printing.", "10223 Select at least one FI for the family before printing.")>
+    Public Sub PrintRefuses(family As Integer, refusal As String, message As String, screenMessage As String)
         Using run As New ProgramRun(family, printer:=If(refusal = "no printer", "", "MICR"))
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
+            FoodBenefitsSteps.AlertPanel(run).Visible = False
             Select Case refusal
+                Case "no printer"
+                    view.chkMailed.Checked = True
+                    ProgramRun.Choose(view.cboReason, 2)
                 Case "mailed without reason"
                     view.chkMailed.Checked = True
                 Case "override without reason"
                     view.rdoOverrideProration.Checked = True
+                    view.chkMailed.Checked = False
                 Case "no FI ticked"
                     FoodBenefitsSteps.FINodes(view).ForEach(Sub(n) n.Checked = False)
             End Select
+            Assert.Equal(screenMessage, String.Join("|", FoodBenefitsSteps.ScreenMessages(run)))
+            If screenMessage = "" Then Assert.True(FoodBenefitsSteps.AlertPanel(run).Visible)
             run.Messages.Clear()
 
             view.btnPrint.PerformClick()

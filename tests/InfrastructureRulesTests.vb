@@ -73,32 +73,6 @@ Public Class InfrastructureRulesTests
         End Using
     End Sub
 
-    <Theory>
-    <InlineData(False, 2)>
-    <InlineData(False, 4)>
-    <InlineData(True, 1)>
-    Public Sub ExpandToSeeShowsEveryNodeOfTheLevelAndNothingBelowIt(byParticipant As Boolean, level As Integer)
-        Using run As New ProgramRun()
-            run.Main.OpenFoodBenefits()
-            Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
-            If byParticipant Then view.rdoParticipant.Checked = True
-
-            view.cboExpandToSee.SelectedValue = level & "   "
-
-            Dim levelNodes As List(Of Node) = NodesOf(view, level)
-            Assert.NotEmpty(levelNodes)
-            For Each n As Node In levelNodes
-                Assert.False(n.IsExpanded)
-                Dim parent As TreeNode = n.Parent
-                While parent IsNot Nothing
-                    Assert.True(parent.IsExpanded)
-                    parent = parent.Parent
-                End While
-            Next
-            Assert.Null(view.treFI.SelectedNode)
-        End Using
-    End Sub
-
     <Fact>
     Public Sub OnlyNewFIsTakeAUsersTickAndNodesWithoutBoxTakeNone()
         Using run As New ProgramRun()
