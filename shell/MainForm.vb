@@ -206,7 +206,8 @@ Public Class MainForm
 
     Private Sub BuildWindow()
         Text = "Food Benefits"
-        ClientSize = New Size(1140, 640)
+        ' Room for the whole Food Benefits view (about 933 px wide under Mono) beside the 330 px alerts panel.
+        ClientSize = New Size(1270, 640)
         StartPosition = FormStartPosition.CenterScreen
 
         Dim mnuFamily As New ToolStripMenuItem("&Family")

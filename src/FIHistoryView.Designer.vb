@@ -314,7 +314,18 @@ Partial Class FIHistoryView
     Friend WithEvents lblAltName As System.Windows.Forms.Label
     Friend WithEvents lblEAPfrmName As System.Windows.Forms.Label
     Friend WithEvents lblEAPto As System.Windows.Forms.Label
+    Friend WithEvents txtAltName As TALMEBEX.Infrastructure.Control.TextBoxNode
+    Friend WithEvents txtEAPFromName As TALMEBEX.Infrastructure.Control.TextBoxNode
+    Friend WithEvents txtEAPToName As TALMEBEX.Infrastructure.Control.TextBoxNode
     Friend WithEvents lblIBID As System.Windows.Forms.Label
+    Friend WithEvents txtIdBdgID As TALMEBEX.Infrastructure.Control.TextBoxNode
+    Friend WithEvents txtLastName As TALMEBEX.Infrastructure.Control.TextBoxNode
+    Friend WithEvents txtFirstName As TALMEBEX.Infrastructure.Control.TextBoxNode
+    Friend WithEvents txtMidInit As TALMEBEX.Infrastructure.Control.TextBoxNode
+    Friend WithEvents txtSSN As TALMEBEX.Infrastructure.Control.TextBoxNode
+    Friend WithEvents dtpEAPPConferenceDt As TALMEBEX.Infrastructure.Control.DateTimePickerNode
+    Friend WithEvents dtpBirthdate As TALMEBEX.Infrastructure.Control.DateTimePickerNode
+    Friend WithEvents cboSuffix As TALMEBEX.Infrastructure.Control.ComboBoxNode
     Friend WithEvents lblDOB As System.Windows.Forms.Label
     Friend WithEvents lblSuffix As System.Windows.Forms.Label
     Friend WithEvents lblSSN As System.Windows.Forms.Label

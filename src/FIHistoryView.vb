@@ -1,3 +1,4 @@
+Imports TALMEBEX.CSViewModule
 Imports TALMEBEX.Infrastructure.Layout
 Imports TALMEBEX.TALMEBEXApplicationBlocks
 Imports TALMEBEX.Infrastructure.Library

@@ -1,0 +1,10 @@
+Namespace Infrastructure.Control
+
+    ''' <summary>
+    ''' A plain combo box.
+    ''' </summary>
+    Public Class ComboBoxNode
+        Inherits ComboBox
+    End Class
+
+End Namespace
