@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports System.Runtime.InteropServices
 
 Namespace Infrastructure.Control
 
@@ -12,9 +11,6 @@ Namespace Infrastructure.Control
     Public Class WICFoodBenefitTreeview
         Inherits TreeView
 
-        ''' <summary>Under Mono the check boxes of nodes that have none are painted over.</summary>
-        Private Shared ReadOnly _isMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
-
         ''' <summary>Width of the check box Mono paints left of the node text.</summary>
         Private Const MonoCheckBoxWidth As Integer = 19
 
@@ -24,9 +20,7 @@ Namespace Infrastructure.Control
 
         Public Sub New()
             MyBase.New()
-            If _isMono Then
-                DrawMode = TreeViewDrawMode.OwnerDrawText
-            End If
+            DrawMode = TreeViewDrawMode.OwnerDrawText
         End Sub
 
 #Region "Properties"
@@ -113,7 +107,6 @@ Namespace Infrastructure.Control
             Finally
                 EndUpdate()
             End Try
-            HideCheckBoxes(Nodes)
         End Sub
 
         Private Sub AddNodes(ByVal target As TreeNodeCollection, ByVal items As IEnumerable, ByVal group As TreeViewGroup)
@@ -198,22 +191,11 @@ Namespace Infrastructure.Control
             End If
         End Sub
 
-        Protected Overrides Sub OnHandleCreated(ByVal e As System.EventArgs)
-            MyBase.OnHandleCreated(e)
-            HideCheckBoxes(Nodes)
-        End Sub
-
         ''' <summary>
-        ''' Under Mono (owner-drawn text): paints the background over the check box of a node that has
+        ''' Owner-drawn text: paints the background over the check box Mono paints for a node that has
         ''' none, then draws the node text, highlighted when selected.
         ''' </summary>
         Protected Overrides Sub OnDrawNode(ByVal e As DrawTreeNodeEventArgs)
-            If Not _isMono Then
-                e.DrawDefault = True
-                MyBase.OnDrawNode(e)
-                Return
-            End If
-
             Dim node As TreeNode = TryCast(e.Node, TreeNode)
             Dim bounds As Rectangle = e.Node.Bounds
             If CheckBoxes AndAlso node IsNot Nothing AndAlso Not node.CheckBox Then
@@ -241,46 +223,6 @@ Namespace Infrastructure.Control
             e.DrawDefault = False
             MyBase.OnDrawNode(e)
         End Sub
-
-        ''' <summary>On Windows, removes the state image (check box) of nodes that have none.</summary>
-        Private Sub HideCheckBoxes(ByVal source As TreeNodeCollection)
-            If _isMono OrElse Not CheckBoxes OrElse Not IsHandleCreated Then Return
-            For Each node As System.Windows.Forms.TreeNode In source
-                Dim ours As TreeNode = TryCast(node, TreeNode)
-                If ours IsNot Nothing AndAlso Not ours.CheckBox Then
-                    Dim item As New TVITEM
-                    item.mask = TVIF_HANDLE Or TVIF_STATE
-                    item.hItem = ours.Handle
-                    item.stateMask = TVIS_STATEIMAGEMASK
-                    item.state = 0
-                    SendMessage(Handle, TVM_SETITEMW, IntPtr.Zero, item)
-                End If
-                HideCheckBoxes(node.Nodes)
-            Next
-        End Sub
-
-        Private Const TVIF_STATE As Integer = &H8
-        Private Const TVIF_HANDLE As Integer = &H10
-        Private Const TVIS_STATEIMAGEMASK As Integer = &HF000
-        Private Const TVM_SETITEMW As Integer = &H113F
-
-        <StructLayout(LayoutKind.Sequential, CharSet:=CharSet.Unicode)> _
-        Private Structure TVITEM
-            Public mask As Integer
-            Public hItem As IntPtr
-            Public state As Integer
-            Public stateMask As Integer
-            Public pszText As IntPtr
-            Public cchTextMax As Integer
-            Public iImage As Integer
-            Public iSelectedImage As Integer
-            Public cChildren As Integer
-            Public lParam As IntPtr
-        End Structure
-
-        <DllImport("user32.dll", CharSet:=CharSet.Unicode)> _
-        Private Shared Function SendMessage(ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByRef lParam As TVITEM) As IntPtr
-        End Function
 
 #End Region
 
