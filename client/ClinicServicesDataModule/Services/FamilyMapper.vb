@@ -1,8 +1,8 @@
 Imports System.Reflection
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
-Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
 Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities.Custom
+Imports TALMEBEX.Services
 
 Namespace ClinicServicesDataModule.Services
 
@@ -180,10 +180,7 @@ Namespace ClinicServicesDataModule.Services
         ''' <summary>A row with the ID and the named fields; a field with no value is sent empty (removes it).</summary>
         Private Function ChangedRow(ByVal name As String, ByVal entity As Object, ByVal id As Guid, ByVal fields As String()) As XElement
             Dim row As New XElement(name, New XAttribute("ID", id.ToString()))
-            For Each field As String In fields
-                Dim value As Object = entity.GetType().GetProperty(field).GetValue(entity, Nothing)
-                row.SetAttributeValue(field, If(XmlEntityMapper.ToText(value), String.Empty))
-            Next
+            XmlEntityMapper.Store(entity, row, fields, True)
             Return row
         End Function
 

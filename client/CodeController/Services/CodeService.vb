@@ -1,6 +1,6 @@
 Imports TALMEBEX.CodeController.Interface.BusinessEntities
 Imports TALMEBEX.CodeController.Interface.Services
-Imports TALMEBEX.Infrastructure.Library
+Imports TALMEBEX.Services
 Imports TALMEBEX.Services.SystemAdministration
 
 Namespace CodeController.Services

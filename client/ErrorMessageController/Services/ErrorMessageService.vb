@@ -1,6 +1,6 @@
 Imports TALMEBEX.ErrorMessageController.Interface.BusinessEntities
 Imports TALMEBEX.ErrorMessageController.Interface.Services
-Imports TALMEBEX.Infrastructure.Library
+Imports TALMEBEX.Services
 Imports TALMEBEX.Services.SystemAdministration
 
 Namespace ErrorMessageController.Services

@@ -1,7 +1,7 @@
 Imports TALMEBEX.FoodRuleController.Interface.BusinessEntities
 Imports TALMEBEX.FoodRuleController.Interface.Services
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
-Imports TALMEBEX.Infrastructure.Library
+Imports TALMEBEX.Services
 Imports TALMEBEX.Services.FoodRules
 
 Namespace FoodRuleController.Services

@@ -1,7 +1,7 @@
 Imports TALMEBEX.Infrastructure.Interface
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
-Imports TALMEBEX.Infrastructure.Library
 Imports TALMEBEX.LoginController.Interface.Services
+Imports TALMEBEX.Services
 Imports TALMEBEX.Services.SystemAdministration
 
 Namespace LoginController.Services

@@ -1,4 +1,4 @@
-Imports TALMEBEX.Infrastructure.Library
+Imports TALMEBEX.Services
 Imports TALMEBEX.Services.SystemAdministration
 Imports TALMEBEX.SystemParameterController.Interface.BusinessEntities
 Imports TALMEBEX.SystemParameterController.Interface.Services

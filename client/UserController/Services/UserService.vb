@@ -1,4 +1,4 @@
-Imports TALMEBEX.Infrastructure.Library
+Imports TALMEBEX.Services
 Imports TALMEBEX.Services.SystemAdministration
 Imports TALMEBEX.UserController.Interface.BusinessEntities
 Imports TALMEBEX.UserController.Interface.Services

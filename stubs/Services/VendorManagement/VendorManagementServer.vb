@@ -25,13 +25,13 @@ Namespace TALMEBEX.Services.VendorManagement
             If row Is Nothing Then Return result
 
             Dim fi As New FIDatasetFI()
-            Fill(fi, row)
+            XmlEntityMapper.Fill(fi, row)
             fi.FIVendorInfoList = New FIVendorInfo() {}
             Dim vendorID As String = CStr(row.Attribute("Vend_ID"))
             If Not String.IsNullOrEmpty(vendorID) Then
                 Dim vendor As XElement = DataServer.Table("Vendors").FirstOrDefault(
                     Function(v) String.Equals(CStr(v.Attribute("Vend_ID")), vendorID, StringComparison.OrdinalIgnoreCase))
-                If vendor IsNot Nothing Then fi.FIVendorInfoList = New FIVendorInfo() {Fill(New FIVendorInfo(), vendor)}
+                If vendor IsNot Nothing Then fi.FIVendorInfoList = New FIVendorInfo() {XmlEntityMapper.Fill(New FIVendorInfo(), vendor)}
             End If
             ' The participant: the row named by the FI's Part_ID, else the row the FI is kept under.
             Dim partID As String = CStr(row.Attribute("Part_ID"))
@@ -43,28 +43,12 @@ Namespace TALMEBEX.Services.VendorManagement
             If part IsNot Nothing AndAlso part IsNot families AndAlso part.Attribute("ID") IsNot Nothing Then
                 ' The names and member number are kept on the family member the participant belongs to.
                 Dim member As XElement = If(part.Attribute("FirstName") Is Nothing AndAlso part.Parent IsNot Nothing, part.Parent, part)
-                fi.FIParticipantInfo = Fill(New FIParticipantInfo(), member)
+                fi.FIParticipantInfo = XmlEntityMapper.Fill(New FIParticipantInfo(), member)
                 fi.FIParticipantInfo.Part_ID = New Guid(CStr(part.Attribute("ID")))
                 fi.FIParticipantInfo.PersonID = CStr(member.Attribute("FFMemberID"))
             End If
             result.FIList = New FIDatasetFI() {fi}
             Return result
-        End Function
-
-        ''' <summary>Copies the attributes of a row into the like-named simple properties of an object.</summary>
-        Private Shared Function Fill(Of T)(target As T, row As XElement) As T
-            For Each a As XAttribute In row.Attributes()
-                Dim p = GetType(T).GetProperty(a.Name.LocalName)
-                If p Is Nothing OrElse Not p.CanWrite Then Continue For
-                Dim type As Type = If(Nullable.GetUnderlyingType(p.PropertyType), p.PropertyType)
-                If a.Value = "" AndAlso type IsNot GetType(String) Then Continue For
-                If type Is GetType(Guid) Then
-                    p.SetValue(target, New Guid(a.Value), Nothing)
-                ElseIf type Is GetType(String) OrElse type Is GetType(Integer) OrElse type Is GetType(Boolean) Then
-                    p.SetValue(target, Convert.ChangeType(a.Value, type, CultureInfo.InvariantCulture), Nothing)
-                End If
-            Next
-            Return target
         End Function
 
     End Class

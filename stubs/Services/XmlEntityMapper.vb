@@ -1,7 +1,9 @@
+' The stand-in web services' rows (see DataServer) read into objects and written from them, by the
+' server classes and by the program's services that call them.
 Imports System.Globalization
 Imports System.Reflection
 
-Namespace Infrastructure.Library
+Namespace TALMEBEX.Services
 
     ''' <summary>
     ''' Copies the attributes of a data element into the like-named properties of an entity, and back.
@@ -27,11 +29,15 @@ Namespace Infrastructure.Library
             Return Fill(New T(), element)
         End Function
 
-        ''' <summary>Writes the named properties of the entity as attributes of the element (Nothing removes one).</summary>
-        Public Sub Store(entity As Object, element As XElement, ParamArray names As String())
+        ''' <summary>
+        ''' Writes the named properties of the entity as attributes of the element. Nothing removes one, or
+        ''' with nothingAsEmpty writes it empty (what asks the server to remove the field).
+        ''' </summary>
+        Public Sub Store(entity As Object, element As XElement, names As String(), Optional nothingAsEmpty As Boolean = False)
             For Each name As String In names
                 Dim p As PropertyInfo = FindProperty(entity.GetType(), name)
-                element.SetAttributeValue(name, ToText(p.GetValue(entity, Nothing)))
+                Dim text As String = ToText(p.GetValue(entity, Nothing))
+                element.SetAttributeValue(name, If(text Is Nothing AndAlso nothingAsEmpty, String.Empty, text))
             Next
         End Sub
 
