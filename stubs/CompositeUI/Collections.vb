@@ -11,7 +11,7 @@ Namespace Microsoft.Practices.CompositeUI
         Private ReadOnly _workItem As WorkItem
         Private ReadOnly _services As New Dictionary(Of Type, Object)
 
-        Friend Sub New(workItem As WorkItem)
+        Friend Sub New(ByVal workItem As WorkItem)
             _workItem = workItem
         End Sub
 
@@ -19,11 +19,11 @@ Namespace Microsoft.Practices.CompositeUI
         ''' The service registered under T in this work item or the nearest parent; Nothing when
         ''' absent, or an exception when ensureExists is True.
         ''' </summary>
-        Public Function [Get](Of T)(Optional ensureExists As Boolean = False) As T
+        Public Function [Get](Of T)(Optional ByVal ensureExists As Boolean = False) As T
             Return CType([Get](GetType(T), ensureExists), T)
         End Function
 
-        Public Function [Get](serviceType As Type, Optional ensureExists As Boolean = False) As Object
+        Public Function [Get](ByVal serviceType As Type, Optional ByVal ensureExists As Boolean = False) As Object
             Dim wi As WorkItem = _workItem
             Do While wi IsNot Nothing
                 Dim service As Object = Nothing
@@ -54,7 +54,7 @@ Namespace Microsoft.Practices.CompositeUI
         Private ReadOnly _workItem As WorkItem
         Private ReadOnly _objects As New List(Of Object)
 
-        Friend Sub New(workItem As WorkItem)
+        Friend Sub New(ByVal workItem As WorkItem)
             _workItem = workItem
         End Sub
 
@@ -62,7 +62,7 @@ Namespace Microsoft.Practices.CompositeUI
             Return CType(AddNew(GetType(T)), T)
         End Function
 
-        Friend Function AddNew(type As Type) As Object
+        Friend Function AddNew(ByVal type As Type) As Object
             Dim obj As Object = ObjectFactory.Build(type, _workItem)
             _objects.Add(obj)
             Return obj
@@ -72,13 +72,13 @@ Namespace Microsoft.Practices.CompositeUI
         ''' Adds an existing object: its ServiceDependency and CreateNew properties are set and its
         ''' publications and subscriptions join the event broker.
         ''' </summary>
-        Public Sub Add(item As Object)
+        Public Sub Add(ByVal item As Object)
             If _objects.Any(Function(o) o Is item) Then Return
             ObjectFactory.BuildUp(item, _workItem)
             _objects.Add(item)
         End Sub
 
-        Public Sub Remove(item As Object)
+        Public Sub Remove(ByVal item As Object)
             _objects.RemoveAll(Function(o) o Is item)
             _workItem.Broker.Unregister(item)
         End Sub
@@ -93,11 +93,11 @@ Namespace Microsoft.Practices.CompositeUI
         Private ReadOnly _workItem As WorkItem
         Private ReadOnly _workspaces As New Dictionary(Of String, IWorkspace)
 
-        Friend Sub New(workItem As WorkItem)
+        Friend Sub New(ByVal workItem As WorkItem)
             _workItem = workItem
         End Sub
 
-        Default Public ReadOnly Property Item(name As String) As IWorkspace
+        Default Public ReadOnly Property Item(ByVal name As String) As IWorkspace
             Get
                 Dim wi As WorkItem = _workItem
                 Do While wi IsNot Nothing
@@ -109,7 +109,7 @@ Namespace Microsoft.Practices.CompositeUI
             End Get
         End Property
 
-        Public Sub Add(workspace As IWorkspace, name As String)
+        Public Sub Add(ByVal workspace As IWorkspace, ByVal name As String)
             _workspaces.Add(name, workspace)
         End Sub
 
@@ -123,7 +123,7 @@ Namespace Microsoft.Practices.CompositeUI
         Private ReadOnly _workItem As WorkItem
         Private ReadOnly _children As New List(Of WorkItem)
 
-        Friend Sub New(workItem As WorkItem)
+        Friend Sub New(ByVal workItem As WorkItem)
             _workItem = workItem
         End Sub
 

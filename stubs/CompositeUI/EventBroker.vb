@@ -32,7 +32,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
     Public Class EventPublicationAttribute
         Inherits Attribute
 
-        Public Sub New(topic As String, scope As PublicationScope)
+        Public Sub New(ByVal topic As String, ByVal scope As PublicationScope)
             Me.Topic = topic
             Me.Scope = scope
         End Sub
@@ -48,11 +48,11 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
     Public Class EventSubscriptionAttribute
         Inherits Attribute
 
-        Public Sub New(topic As String)
+        Public Sub New(ByVal topic As String)
             Me.Topic = topic
         End Sub
 
-        Public Sub New(topic As String, thread As ThreadOption)
+        Public Sub New(ByVal topic As String, ByVal thread As ThreadOption)
             Me.Topic = topic
             Me.Thread = thread
         End Sub
@@ -85,7 +85,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
             Public EventInfo As EventInfo
             Public Handler As [Delegate]
 
-            Public Sub Raise(sender As Object, e As System.EventArgs)
+            Public Sub Raise(ByVal sender As Object, ByVal e As System.EventArgs)
                 Broker.Fire(Topic, sender, e, WorkItem, Scope)
             End Sub
         End Class
@@ -98,7 +98,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
         ''' Hooks the object's publishing events and subscribes its subscribing methods, walking its
         ''' own classes (not the framework's). An object is registered only once.
         ''' </summary>
-        Public Sub Register(obj As Object, workItem As WorkItem)
+        Public Sub Register(ByVal obj As Object, ByVal workItem As WorkItem)
             If obj Is Nothing OrElse _registered.Any(Function(o) o Is obj) Then Return
             _registered.Add(obj)
 
@@ -128,7 +128,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
         ''' <summary>
         ''' An override that repeats its base's subscription is subscribed once.
         ''' </summary>
-        Private Function IsSubscribed(obj As Object, topic As String, method As MethodInfo) As Boolean
+        Private Function IsSubscribed(ByVal obj As Object, ByVal topic As String, ByVal method As MethodInfo) As Boolean
             Dim baseMethod As MethodInfo = method.GetBaseDefinition()
             Return _subscriptions.Any(Function(s) s.Target Is obj AndAlso s.Topic = topic AndAlso s.Method.GetBaseDefinition().Equals(baseMethod))
         End Function
@@ -136,7 +136,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
         ''' <summary>
         ''' Removes the object's subscriptions and unhooks its publishing events.
         ''' </summary>
-        Public Sub Unregister(obj As Object)
+        Public Sub Unregister(ByVal obj As Object)
             If obj Is Nothing Then Return
             _registered.RemoveAll(Function(o) o Is obj)
             _subscriptions.RemoveAll(Function(s) s.Target Is obj)
@@ -150,7 +150,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
         ''' Calls, in subscription order and synchronously, every subscriber of the topic whose work
         ''' item lies in the scope. A subscriber's exception reaches the publisher unchanged.
         ''' </summary>
-        Public Sub Fire(topic As String, sender As Object, e As System.EventArgs, publisher As WorkItem, scope As PublicationScope)
+        Public Sub Fire(ByVal topic As String, ByVal sender As Object, ByVal e As System.EventArgs, ByVal publisher As WorkItem, ByVal scope As PublicationScope)
             For Each s As Subscription In _subscriptions.Where(Function(x) x.Topic = topic).ToList()
                 ' A subscriber removed by an earlier handler of the same firing is skipped.
                 If Not _subscriptions.Contains(s) OrElse Not InScope(s.WorkItem, publisher, scope) Then Continue For
@@ -158,7 +158,7 @@ Namespace Microsoft.Practices.CompositeUI.EventBroker
             Next
         End Sub
 
-        Private Shared Function InScope(subscriber As WorkItem, publisher As WorkItem, scope As PublicationScope) As Boolean
+        Private Shared Function InScope(ByVal subscriber As WorkItem, ByVal publisher As WorkItem, ByVal scope As PublicationScope) As Boolean
             Select Case scope
                 Case PublicationScope.WorkItem
                     Return subscriber Is publisher

@@ -13,7 +13,7 @@ Namespace Microsoft.Practices.CompositeUI
         ''' public one with most parameters, each parameter resolved as a service dependency; then
         ''' BuildUp.
         ''' </summary>
-        Public Function Build(type As Type, workItem As WorkItem) As Object
+        Public Function Build(ByVal type As Type, ByVal workItem As WorkItem) As Object
             Dim ctors As ConstructorInfo() = type.GetConstructors()
             Dim ctor As ConstructorInfo = ctors.FirstOrDefault(Function(c) c.IsDefined(GetType(InjectionConstructorAttribute), False))
             If ctor Is Nothing Then ctor = ctors.OrderByDescending(Function(c) c.GetParameters().Length).FirstOrDefault()
@@ -35,7 +35,7 @@ Namespace Microsoft.Practices.CompositeUI
         ''' Sets the ServiceDependency and CreateNew properties of an object, then joins it to the
         ''' event broker of the work item.
         ''' </summary>
-        Public Sub BuildUp(obj As Object, workItem As WorkItem)
+        Public Sub BuildUp(ByVal obj As Object, ByVal workItem As WorkItem)
             For Each prop As PropertyInfo In obj.GetType().GetProperties(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic)
                 If Not prop.CanWrite OrElse prop.GetIndexParameters().Length > 0 Then Continue For
                 Dim value As Object
@@ -55,7 +55,7 @@ Namespace Microsoft.Practices.CompositeUI
         ''' A dependency of type WorkItem is the work item itself; any other type is a service that
         ''' must be registered in the work item or a parent.
         ''' </summary>
-        Private Function Resolve(dependencyType As Type, workItem As WorkItem, usedBy As String) As Object
+        Private Function Resolve(ByVal dependencyType As Type, ByVal workItem As WorkItem, ByVal usedBy As String) As Object
             If dependencyType Is GetType(WorkItem) Then Return workItem
             Dim service As Object = workItem.Services.Get(dependencyType)
             If service Is Nothing Then Throw New InvalidOperationException("Service " & dependencyType.FullName & " needed by " & usedBy & " is not registered.")
@@ -65,7 +65,7 @@ Namespace Microsoft.Practices.CompositeUI
         ''' <summary>
         ''' Calls a method by reflection; an exception thrown inside it is rethrown unchanged.
         ''' </summary>
-        Public Function Invoke(method As MethodInfo, target As Object, args As Object()) As Object
+        Public Function Invoke(ByVal method As MethodInfo, ByVal target As Object, ByVal args As Object()) As Object
             Try
                 Return method.Invoke(target, args)
             Catch ex As TargetInvocationException When ex.InnerException IsNot Nothing

@@ -8,7 +8,7 @@ Namespace Microsoft.Practices.CompositeUI.SmartParts
         ''' <summary>
         ''' Shows the view; smartPartInfo may be Nothing.
         ''' </summary>
-        Sub Show(smartPart As Object, smartPartInfo As ISmartPartInfo)
+        Sub Show(ByVal smartPart As Object, ByVal smartPartInfo As ISmartPartInfo)
     End Interface
 
     ''' <summary>

@@ -53,7 +53,7 @@ Namespace Microsoft.Practices.CompositeUI
             End Get
         End Property
 
-        Friend Sub Attach(parent As WorkItem)
+        Friend Sub Attach(ByVal parent As WorkItem)
             _parent = parent
             OnAttached()
         End Sub

@@ -17,7 +17,7 @@ Namespace Microsoft.Practices.EnterpriseLibrary.Validation
         ''' Calls every method of the target's class (and its base classes) marked SelfValidation,
         ''' each shaped Sub X(results As ValidationResults), and returns the collected results.
         ''' </summary>
-        Public Shared Function Validate(Of T)(target As T) As ValidationResults
+        Public Shared Function Validate(Of T)(ByVal target As T) As ValidationResults
             Dim results As New ValidationResults()
             If target Is Nothing Then Return results
             Dim type As Type = target.GetType()
@@ -51,7 +51,7 @@ Namespace Microsoft.Practices.EnterpriseLibrary.Validation
     ''' </summary>
     Public Class ValidationResult
 
-        Public Sub New(message As String, target As Object, key As String)
+        Public Sub New(ByVal message As String, ByVal target As Object, ByVal key As String)
             Me.Message = message
             Me.Target = target
             Me.Key = key
@@ -72,7 +72,7 @@ Namespace Microsoft.Practices.EnterpriseLibrary.Validation
 
         Private ReadOnly _results As New List(Of ValidationResult)
 
-        Public Sub AddResult(result As ValidationResult)
+        Public Sub AddResult(ByVal result As ValidationResult)
             _results.Add(result)
         End Sub
 

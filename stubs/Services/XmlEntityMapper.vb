@@ -10,12 +10,12 @@ Namespace TALMEBEX.Services
     ''' </summary>
     Public Module XmlEntityMapper
 
-        Private Function FindProperty(t As Type, name As String) As PropertyInfo
+        Private Function FindProperty(ByVal t As Type, ByVal name As String) As PropertyInfo
             Return t.GetProperty(name, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
         End Function
 
         ''' <summary>Sets each writable property named by an attribute of the element.</summary>
-        Public Function Fill(Of T)(entity As T, element As XElement) As T
+        Public Function Fill(Of T)(ByVal entity As T, ByVal element As XElement) As T
             For Each a As XAttribute In element.Attributes()
                 Dim p As PropertyInfo = FindProperty(entity.GetType(), a.Name.LocalName)
                 If p Is Nothing OrElse Not p.CanWrite Then Continue For
@@ -25,7 +25,7 @@ Namespace TALMEBEX.Services
         End Function
 
         ''' <summary>Creates an entity of type T filled from the element.</summary>
-        Public Function Read(Of T As New)(element As XElement) As T
+        Public Function Read(Of T As New)(ByVal element As XElement) As T
             Return Fill(New T(), element)
         End Function
 
@@ -33,7 +33,7 @@ Namespace TALMEBEX.Services
         ''' Writes the named properties of the entity as attributes of the element. Nothing removes one, or
         ''' with nothingAsEmpty writes it empty (what asks the server to remove the field).
         ''' </summary>
-        Public Sub Store(entity As Object, element As XElement, names As String(), Optional nothingAsEmpty As Boolean = False)
+        Public Sub Store(ByVal entity As Object, ByVal element As XElement, ByVal names As String(), Optional ByVal nothingAsEmpty As Boolean = False)
             For Each name As String In names
                 Dim p As PropertyInfo = FindProperty(entity.GetType(), name)
                 Dim text As String = ToText(p.GetValue(entity, Nothing))
@@ -41,7 +41,7 @@ Namespace TALMEBEX.Services
             Next
         End Sub
 
-        Public Function ToText(value As Object) As String
+        Public Function ToText(ByVal value As Object) As String
             If value Is Nothing Then Return Nothing
             If TypeOf value Is DateTimeOffset Then Return CType(value, DateTimeOffset).ToString("o", CultureInfo.InvariantCulture)
             If TypeOf value Is Date Then Return CDate(value).ToString("o", CultureInfo.InvariantCulture)
@@ -49,7 +49,7 @@ Namespace TALMEBEX.Services
             Return Convert.ToString(value, CultureInfo.InvariantCulture)
         End Function
 
-        Public Function ConvertText(text As String, target As Type) As Object
+        Public Function ConvertText(ByVal text As String, ByVal target As Type) As Object
             Dim t As Type = If(Nullable.GetUnderlyingType(target), target)
             If text Is Nothing OrElse (text = "" AndAlso t IsNot GetType(String)) Then
                 Return If(t Is target AndAlso t.IsValueType, Activator.CreateInstance(t), Nothing)

@@ -26,7 +26,7 @@ Namespace TALMEBEX.Devices
         ''' Shows the text on the pad and waits for a signature. The signer is the first of the signers
         ''' offered, picks the first non-blank person type offered and signs; the image is blank.
         ''' </summary>
-        Public Shared Function Capture(text As String, personTypes As IEnumerable(Of String), signers As IEnumerable(Of String)) As SignaturePadCapture
+        Public Shared Function Capture(ByVal text As String, ByVal personTypes As IEnumerable(Of String), ByVal signers As IEnumerable(Of String)) As SignaturePadCapture
             Dim result As New SignaturePadCapture()
             If personTypes IsNot Nothing Then
                 result.PersonType = personTypes.FirstOrDefault(Function(p) Not String.IsNullOrWhiteSpace(p))

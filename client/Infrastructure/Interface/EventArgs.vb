@@ -9,7 +9,7 @@ Namespace Infrastructure.Interface
         Public Sub New()
         End Sub
 
-        Public Sub New(data As T)
+        Public Sub New(ByVal data As T)
             Me.Data = data
         End Sub
 
@@ -22,7 +22,7 @@ Namespace Infrastructure.Interface
     Public Class EventArgs(Of T1, T2)
         Inherits System.EventArgs
 
-        Public Sub New(data1 As T1, data2 As T2)
+        Public Sub New(ByVal data1 As T1, ByVal data2 As T2)
             Me.Data1 = data1
             Me.Data2 = data2
         End Sub

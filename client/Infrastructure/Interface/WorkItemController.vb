@@ -20,14 +20,14 @@ Namespace Infrastructure.Interface
         ''' <summary>
         ''' Builds a new view in the work item's SmartParts and shows it in the named workspace.
         ''' </summary>
-        Protected Function ShowViewInWorkspace(Of TView)(workspaceName As String) As TView
+        Protected Function ShowViewInWorkspace(Of TView)(ByVal workspaceName As String) As TView
             Return ShowViewInWorkspace(Of TView)(Nothing, workspaceName)
         End Function
 
         ''' <summary>
         ''' Same, showing the view with the given smart part info (its title, for a dialog).
         ''' </summary>
-        Protected Function ShowViewInWorkspace(Of TView)(smartPartInfo As ISmartPartInfo, workspaceName As String) As TView
+        Protected Function ShowViewInWorkspace(Of TView)(ByVal smartPartInfo As ISmartPartInfo, ByVal workspaceName As String) As TView
             Dim view As TView = WorkItem.SmartParts.AddNew(Of TView)()
             WorkItem.Workspaces(workspaceName).Show(view, smartPartInfo)
             Return view

@@ -11,7 +11,7 @@ Namespace TALMEBEX.Services.FoodBenefits
         ''' Marks the family's appointments of that day as completed ("C") and saves; False when the
         ''' family has no appointment that day.
         ''' </summary>
-        Public Shared Function CompleteAppointments(familyID As Guid, day As Date) As Boolean
+        Public Shared Function CompleteAppointments(ByVal familyID As Guid, ByVal day As Date) As Boolean
             Dim id As String = familyID.ToString()
             SyncLock DataServer.Root
                 Dim rows = DataServer.Table("Appointments").Where(

@@ -10,33 +10,33 @@ Namespace TALMEBEX.Services.SystemAdministration
         Private Sub New()
         End Sub
 
-        Private Shared Function Find(table As String, key As String, value As String) As XElement
+        Private Shared Function Find(ByVal table As String, ByVal key As String, ByVal value As String) As XElement
             Return DataServer.Table(table).FirstOrDefault(Function(r) String.Equals(CStr(r.Attribute(key)), value, StringComparison.OrdinalIgnoreCase))
         End Function
 
         ''' <summary>The codes of one code table (active and inactive), in stored order.</summary>
-        Public Shared Function GetCodes(codeTable As Integer) As List(Of XElement)
+        Public Shared Function GetCodes(ByVal codeTable As Integer) As List(Of XElement)
             Dim table As String = codeTable.ToString()
             Return DataServer.Table("Codes").Where(Function(r) CStr(r.Attribute("CodeTable")) = table).ToList()
         End Function
 
         ''' <summary>The message row with that number, or Nothing.</summary>
-        Public Shared Function GetErrorMessage(id As Integer) As XElement
+        Public Shared Function GetErrorMessage(ByVal id As Integer) As XElement
             Return Find("ErrorMessages", "PublicErrorCd", id.ToString())
         End Function
 
         ''' <summary>The parameter row of that name (any case), or Nothing.</summary>
-        Public Shared Function GetSystemParameter(name As String) As XElement
+        Public Shared Function GetSystemParameter(ByVal name As String) As XElement
             Return Find("SystemParameters", "Name", name)
         End Function
 
         ''' <summary>The staff user with that sign-in name, or Nothing.</summary>
-        Public Shared Function GetStaffUser(userID As String) As XElement
+        Public Shared Function GetStaffUser(ByVal userID As String) As XElement
             Return Find("StaffUsers", "UserID", userID)
         End Function
 
         ''' <summary>The staff user with that staff person id, or Nothing.</summary>
-        Public Shared Function GetStaffUser(stfpID As Guid) As XElement
+        Public Shared Function GetStaffUser(ByVal stfpID As Guid) As XElement
             Return Find("StaffUsers", "Stfp_ID", stfpID.ToString())
         End Function
 
@@ -45,18 +45,18 @@ Namespace TALMEBEX.Services.SystemAdministration
         End Function
 
         ''' <summary>The security rights of a staff user, one row per unit.</summary>
-        Public Shared Function GetSecurityRights(stfpID As Guid) As List(Of XElement)
+        Public Shared Function GetSecurityRights(ByVal stfpID As Guid) As List(Of XElement)
             Dim id As String = stfpID.ToString()
             Return DataServer.Table("SecurityRights").Where(Function(r) String.Equals(CStr(r.Attribute("Stfp_ID")), id, StringComparison.OrdinalIgnoreCase)).ToList()
         End Function
 
         ''' <summary>The application settings row of a staff user, or Nothing.</summary>
-        Public Shared Function GetUserApplicationSettings(stfpID As Guid) As XElement
+        Public Shared Function GetUserApplicationSettings(ByVal stfpID As Guid) As XElement
             Return Find("UserApplicationSettings", "Stfp_ID", stfpID.ToString())
         End Function
 
         ''' <summary>The clinic row, or Nothing.</summary>
-        Public Shared Function GetClinic(clinicID As Guid) As XElement
+        Public Shared Function GetClinic(ByVal clinicID As Guid) As XElement
             Return Find("Clinics", "Cln_ID", clinicID.ToString())
         End Function
 
@@ -64,7 +64,7 @@ Namespace TALMEBEX.Services.SystemAdministration
         ''' Reserves count consecutive FI numbers and returns the first; 0 when the sequence cannot
         ''' give that many. The reservation is saved at once.
         ''' </summary>
-        Public Shared Function ReserveFINumbers(count As Integer) As Integer
+        Public Shared Function ReserveFINumbers(ByVal count As Integer) As Integer
             SyncLock DataServer.Root
                 Dim sequence As XElement = DataServer.Table("FINumberSequence").FirstOrDefault()
                 If sequence Is Nothing OrElse count <= 0 Then Return 0
@@ -78,7 +78,7 @@ Namespace TALMEBEX.Services.SystemAdministration
         End Function
 
         ''' <summary>The signature pad text of a form in a language, or Nothing.</summary>
-        Public Shared Function GetSignaturePadText(typeCode As String, languageCd As String) As XElement
+        Public Shared Function GetSignaturePadText(ByVal typeCode As String, ByVal languageCd As String) As XElement
             Return DataServer.Table("SignaturePadTexts").FirstOrDefault(
                 Function(r) CStr(r.Attribute("TypeCd")) = typeCode AndAlso String.Equals(CStr(r.Attribute("LanguageCd")), languageCd, StringComparison.OrdinalIgnoreCase))
         End Function

@@ -14,7 +14,7 @@ Namespace TALMEBEX.Services.VendorManagement
         ''' The FI with that number, its redeeming vendor (from the FI's Vend_ID) and its participant
         ''' (named as its family member); an empty FIList when no FI has the number.
         ''' </summary>
-        Public Shared Function GetFI(fiNumber As Integer) As FIDatasetEntity
+        Public Shared Function GetFI(ByVal fiNumber As Integer) As FIDatasetEntity
             Dim result As New FIDatasetEntity()
             Dim number As String = fiNumber.ToString(CultureInfo.InvariantCulture)
             Dim families As XElement = DataServer.Root.Element("Families")

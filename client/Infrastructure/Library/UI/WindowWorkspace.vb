@@ -9,7 +9,7 @@ Namespace Infrastructure.Library.UI
     Public Class WindowWorkspace
         Implements IWorkspace
 
-        Public Sub New(owner As Form)
+        Public Sub New(ByVal owner As Form)
             Me.Owner = owner
         End Sub
 
@@ -29,7 +29,7 @@ Namespace Infrastructure.Library.UI
         ''' blocks until the dialog closes. The view's ParentForm is the dialog; closing the view
         ''' closes the dialog. Both are disposed afterwards.
         ''' </summary>
-        Public Sub Show(smartPart As Object, smartPartInfo As ISmartPartInfo) Implements IWorkspace.Show
+        Public Sub Show(ByVal smartPart As Object, ByVal smartPartInfo As ISmartPartInfo) Implements IWorkspace.Show
             Dim view As System.Windows.Forms.Control = DirectCast(smartPart, System.Windows.Forms.Control)
             Dim viewClosed As Boolean = False
 
