@@ -1,19 +1,21 @@
+' The stand-in web services' rows (see DataServer) read into objects and written from them, by the
+' server classes and by the program's services that call them.
 Imports System.Globalization
 Imports System.Reflection
 
-Namespace Infrastructure.Library
+Namespace TALMEBEX.Services
 
     ''' <summary>
     ''' Copies the attributes of a data element into the like-named properties of an entity, and back.
     ''' </summary>
     Public Module XmlEntityMapper
 
-        Private Function FindProperty(t As Type, name As String) As PropertyInfo
+        Private Function FindProperty(ByVal t As Type, ByVal name As String) As PropertyInfo
             Return t.GetProperty(name, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
         End Function
 
         ''' <summary>Sets each writable property named by an attribute of the element.</summary>
-        Public Function Fill(Of T)(entity As T, element As XElement) As T
+        Public Function Fill(Of T)(ByVal entity As T, ByVal element As XElement) As T
             For Each a As XAttribute In element.Attributes()
                 Dim p As PropertyInfo = FindProperty(entity.GetType(), a.Name.LocalName)
                 If p Is Nothing OrElse Not p.CanWrite Then Continue For
@@ -23,19 +25,23 @@ Namespace Infrastructure.Library
         End Function
 
         ''' <summary>Creates an entity of type T filled from the element.</summary>
-        Public Function Read(Of T As New)(element As XElement) As T
+        Public Function Read(Of T As New)(ByVal element As XElement) As T
             Return Fill(New T(), element)
         End Function
 
-        ''' <summary>Writes the named properties of the entity as attributes of the element (Nothing removes one).</summary>
-        Public Sub Store(entity As Object, element As XElement, ParamArray names As String())
+        ''' <summary>
+        ''' Writes the named properties of the entity as attributes of the element. Nothing removes one, or
+        ''' with nothingAsEmpty writes it empty (what asks the server to remove the field).
+        ''' </summary>
+        Public Sub Store(ByVal entity As Object, ByVal element As XElement, ByVal names As String(), Optional ByVal nothingAsEmpty As Boolean = False)
             For Each name As String In names
                 Dim p As PropertyInfo = FindProperty(entity.GetType(), name)
-                element.SetAttributeValue(name, ToText(p.GetValue(entity, Nothing)))
+                Dim text As String = ToText(p.GetValue(entity, Nothing))
+                element.SetAttributeValue(name, If(text Is Nothing AndAlso nothingAsEmpty, String.Empty, text))
             Next
         End Sub
 
-        Public Function ToText(value As Object) As String
+        Public Function ToText(ByVal value As Object) As String
             If value Is Nothing Then Return Nothing
             If TypeOf value Is DateTimeOffset Then Return CType(value, DateTimeOffset).ToString("o", CultureInfo.InvariantCulture)
             If TypeOf value Is Date Then Return CDate(value).ToString("o", CultureInfo.InvariantCulture)
@@ -43,7 +49,7 @@ Namespace Infrastructure.Library
             Return Convert.ToString(value, CultureInfo.InvariantCulture)
         End Function
 
-        Public Function ConvertText(text As String, target As Type) As Object
+        Public Function ConvertText(ByVal text As String, ByVal target As Type) As Object
             Dim t As Type = If(Nullable.GetUnderlyingType(target), target)
             If text Is Nothing OrElse (text = "" AndAlso t IsNot GetType(String)) Then
                 Return If(t Is target AndAlso t.IsValueType, Activator.CreateInstance(t), Nothing)
