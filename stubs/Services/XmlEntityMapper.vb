@@ -41,7 +41,7 @@ Namespace TALMEBEX.Services
             Next
         End Sub
 
-        Public Function ToText(ByVal value As Object) As String
+        Private Function ToText(ByVal value As Object) As String
             If value Is Nothing Then Return Nothing
             If TypeOf value Is DateTimeOffset Then Return CType(value, DateTimeOffset).ToString("o", CultureInfo.InvariantCulture)
             If TypeOf value Is Date Then Return CDate(value).ToString("o", CultureInfo.InvariantCulture)
@@ -49,7 +49,7 @@ Namespace TALMEBEX.Services
             Return Convert.ToString(value, CultureInfo.InvariantCulture)
         End Function
 
-        Public Function ConvertText(ByVal text As String, ByVal target As Type) As Object
+        Private Function ConvertText(ByVal text As String, ByVal target As Type) As Object
             Dim t As Type = If(Nullable.GetUnderlyingType(target), target)
             If text Is Nothing OrElse (text = "" AndAlso t IsNot GetType(String)) Then
                 Return If(t Is target AndAlso t.IsValueType, Activator.CreateInstance(t), Nothing)
