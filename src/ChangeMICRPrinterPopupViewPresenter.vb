@@ -36,9 +36,10 @@ Public Class ChangeMICRPrinterPopupViewPresenter
     End Property
 
     ''' <summary>
-    ''' OnViewReady must have run first so that _appSettings is set.
+    ''' Saves into the settings OnViewReady read, or into new settings when none were cached.
     ''' </summary>
     Public Sub SaveMICRPrinter(ByVal newPrinter As String)
+        If _appSettings Is Nothing Then _appSettings = New cApplicationSettings()
         _appSettings.MICRPrinter = newPrinter
 
         'Set the  Application Settings values

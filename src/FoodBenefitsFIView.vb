@@ -217,7 +217,7 @@ Public Class FoodBenefitsFIView
         Dim _pkgAccessItem As IUnitAccess = _presenter.SetSecurity(_pkgViewName)
         ' Adding food packages is governed by the "FD Food Package" security entry, not this
         ' view's.
-        _changePkgAccessible = _pkgAccessItem.CanAdd
+        _changePkgAccessible = _pkgAccessItem IsNot Nothing AndAlso _pkgAccessItem.CanAdd
 
 
         SetupStandardView()
@@ -315,9 +315,9 @@ Public Class FoodBenefitsFIView
         'Disable printing functionality if user cannot print or reprint or void
         Dim _unitSecurityList As IUnitAccess = _presenter.SetSecurity("FD Issue Benefits")
         ' Print, reprint and void are turned off when the user can edit but lacks execute rights
-        ' on "FD Issue Benefits". Mail status is not affected. Without edit rights they are
-        ' already off.
-        If _canEdit AndAlso Not _unitSecurityList.CanExecute Then
+        ' on "FD Issue Benefits", or has no entry for it. Mail status is not affected. Without
+        ' edit rights they are already off.
+        If _canEdit AndAlso (_unitSecurityList Is Nothing OrElse Not _unitSecurityList.CanExecute) Then
             btnPrint.Enabled = False
             llblReprint.Enabled = False
             llblVoid.Enabled = False

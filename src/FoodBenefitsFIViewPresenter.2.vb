@@ -161,7 +161,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
             RemoveUnusedAddedFIs()
         End If
         _saveFamilyError = False
-        MyBase.SaveBenefitFamily()
+        Return MyBase.SaveBenefitFamily()
 
 
     End Function

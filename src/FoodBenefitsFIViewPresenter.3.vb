@@ -270,9 +270,8 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
                         ' The period date is the family day in the instrument's first-use
                         ' month. For example, first use in month 3 with floating day 15 gives
-                        ' day 15 of month 3. The day must exist in that month, or the DateTime
-                        ' constructor throws.
-                        Dim calculatedNonMonetarilyApart As New DateTime(myfi.FirstUseDt.Value.Year, myfi.FirstUseDt.Value.Month, _derivedFamilyDayToUse)
+                        ' day 15 of month 3. A day past the month's end gives its last day.
+                        Dim calculatedNonMonetarilyApart As New DateTime(myfi.FirstUseDt.Value.Year, myfi.FirstUseDt.Value.Month, Math.Min(_derivedFamilyDayToUse, Date.DaysInMonth(myfi.FirstUseDt.Value.Year, myfi.FirstUseDt.Value.Month)))
                         'check to see if these are already participants in the block list, if not put them there
                         If (myfi.VoidReasonCd Is Nothing OrElse String.IsNullOrEmpty(myfi.VoidReasonCd.Trim)) AndAlso Not IsBlockedParticipantIssuancePeriod(member.ID, calculatedNonMonetarilyApart) Then
                             _preventIssuanceTracker.Add(New BlockedParticipantIssuancePeriod(member.ID, calculatedNonMonetarilyApart))

@@ -204,7 +204,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
             RemoveUnusedAddedFIs()
         End If
         _saveFamilyError = False
-        MyBase.SaveBenefitFamily()
+        Return MyBase.SaveBenefitFamily()
 
     End Function
 
@@ -230,8 +230,8 @@ Partial Public Class FoodBenefitsFIViewPresenter
         End If
         For Each p As cParticipant In parts
             For Each fi As cFI In p.cFIList
-                Dim firstuse As Date
-                Dim lastuse As Date
+                Dim firstuse As Date = Nothing
+                Dim lastuse As Date = Nothing
                 ' A date with no value leaves the local at Date.MinValue. An FI is archived only
                 ' when NumberofDaysBeforeArchivingFI is above zero and more days than that have
                 ' passed since first use. For example, with 90, an FI first used 91 days ago is
@@ -256,10 +256,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
                     Dim hasrepfi As Boolean = (replacedfiout IsNot Nothing AndAlso replacedfiout.Count > 0)
                     'Get arrayform for month period.
                     If Not fi.FirstUseDt Is Nothing AndAlso Not hasrepfi Then
-                        ' The key is the first-use yyyyMMdd number times 10 plus the last-use
-                        ' yyyyMMdd number, so FIs with the same first and last use dates always
-                        ' share a key and fall into one issuance group.
-                        Dim periodmonth As Long = CLng(Convert.ToInt64(firstuse.ToString("yyyyMMdd")) * 10 + Convert.ToInt64(lastuse.ToString("yyyyMMdd")))
+                        ' The key is the first-use yyyyMMdd number times 10^8 plus the last-use
+                        ' yyyyMMdd number, so FIs share a key, and fall into one issuance group,
+                        ' only when their first and last use dates are the same.
+                        Dim periodmonth As Long = CLng(Convert.ToInt64(firstuse.ToString("yyyyMMdd")) * 100000000 + Convert.ToInt64(lastuse.ToString("yyyyMMdd")))
                         Dim periodstring As String = firstuse.ToShortDateString & " - " & lastuse.ToShortDateString
                         'Loop through the issuance first to find out if there is a matching timeperiod, if yes, add the participant to the existing issuance timeperiod
                         Dim issuanceadded As Boolean = False

@@ -47,6 +47,8 @@ Partial Public Class FoodBenefitsFIViewPresenter
         End If
         If FI.LastUseDtDate IsNot Nothing Then
           lastUseDate = FI.LastUseDtDate.Value.Date
+        Else
+          lastUseDate = Nothing
         End If
 
         'Users have the option to hide the old FIs by defining a code lkup, If the parameter is grtr than 0, then we are using the
@@ -68,10 +70,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
             'Going to display this one
             'Dont bother copying, we are going to return only the fields needed, DisplayString fields will be directly referenced from the original collections
             Dim useDateRange As Long
-            ' The period key is the first date's yyyyMMdd value times ten plus the last date's
+            ' The period key is the first date's yyyyMMdd value times 10^8 plus the last date's
             ' yyyyMMdd value, giving one Long to compare. It is only tested for equality, to find
             ' the period folder.
-            useDateRange = CLng(firstUseDate.ToString("yyyyMMdd")) * 10 + CLng(lastUseDate.ToString("yyyyMMdd"))
+            useDateRange = CLng(firstUseDate.ToString("yyyyMMdd")) * 100000000 + CLng(lastUseDate.ToString("yyyyMMdd"))
             Dim useDataStringRange As String
             useDataStringRange = firstUseDate.ToShortDateString & " - " & lastUseDate.ToShortDateString
 

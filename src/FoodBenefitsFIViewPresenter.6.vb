@@ -471,7 +471,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
         For Each p As Custom.FIParticipant In participants
             If participant.BirthDt IsNot Nothing Then
-                If participant.BirthDt.Value < p.BirthDt.Value Then Exit For
+                If p.BirthDt Is Nothing OrElse participant.BirthDt.Value < p.BirthDt.Value Then Exit For
                 i += 1
             Else
                 i += 1

@@ -89,7 +89,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                 Dim latestEndOfBenefits = part.LatestApplicationRec.VOCBenefitEndDtDate.Value.AddMonths(-1) 'can be 4/20/2015
                 'If census intake is 5/05/2015, then that is date used.
                 Dim shiftedIntake As Date = latestEndOfBenefits.AddDays(1) 'May 1, 2015
-                If shiftedIntake >= New Date(System.DateTime.Now.Year, System.DateTime.Now.Month, firstUseDt.Day) Then
+                If shiftedIntake >= New Date(System.DateTime.Now.Year, System.DateTime.Now.Month, Math.Min(firstUseDt.Day, Date.DaysInMonth(System.DateTime.Now.Year, System.DateTime.Now.Month))) Then
                     noOfBenefitPeriods += 1
                     _hasFamilyGottenExtraMonth = True
                 End If

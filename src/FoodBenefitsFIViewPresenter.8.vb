@@ -277,10 +277,11 @@ Partial Public Class FoodBenefitsFIViewPresenter
                         End If
                     Next
 
-                    ' foodItemIssued is not reset for each item, so once it turns True it stays
-                    ' True for the later items. The indexer assignment also adds sequence numbers
-                    ' that were missing from itemsVoided.
+                    ' foodItemIssued is reset for each item, so only an FI of this item's sequence
+                    ' marks it issued. The indexer assignment also adds sequence numbers that were
+                    ' missing from itemsVoided.
                     For Each fitm As cFIFoodItem In issuableFoodItems
+                        foodItemIssued = False
                         For Each fi As cFI In FilteredFinosThisMonth
                             If fi.FISeqNr = fitm.FISeqNr Then
                                 If selectedAllSameFIFIEdwReissue Then

@@ -130,12 +130,12 @@ Public Class ReissueFIPopup
     Private Sub grdFIsToReissue_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdFIsToReissue.CellContentClick
 
         If e.ColumnIndex = chkReissue.Index Then
+            SetStatusBarError(Nothing)
             btnPrint.Enabled = False
             ' The workspace cannot close while picks are pending; only a successful Print or
             ' Cancel sets CanClose back to True.
             _presenter.MyWorkSpace.CanClose = False
         End If
-        SetStatusBarError(Nothing)
 
     End Sub
 

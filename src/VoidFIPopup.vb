@@ -213,7 +213,7 @@ Public Class VoidFIPopup
             Dim combo As ComboBox = CType(grdFIsToVoid.EditingControl, ComboBox)
 
             ' Read before DataSource is replaced, since rebinding resets the selection; an
-            ' inactive current code falls back to the first entry.
+            ' inactive or missing current code falls back to the first entry.
             Dim cboVoidCode As cCode = combo.SelectedItem
 
             combo.DisplayMember = "LongDc"
@@ -227,7 +227,7 @@ Public Class VoidFIPopup
                 combo.DataSource = activeVoidReasonCodes
             End If
 
-            If cboVoidCode.Status = "A" Then
+            If cboVoidCode IsNot Nothing AndAlso cboVoidCode.Status = "A" Then
                 combo.SelectedItem = cboVoidCode
             Else
                 combo.SelectedIndex = 0

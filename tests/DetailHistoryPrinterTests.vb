@@ -171,7 +171,9 @@ Public Class DetailHistoryPrinterTests
 
     <Fact>
     Public Sub TheMICRPrinterSavedInTheDialogIsTheOnePrintUses()
-        Using run As New ProgramRun(1002, printer:="")
+        Using run As New ProgramRun(1002)
+            ' The cache holds no settings yet.
+            CacheFactory.GetCacheManager("AppSettings").Flush()
             Dim listed As New List(Of String)
             run.OnDialog(Of ChangeMICRPrinterPopup)(Sub(p)
                                                         listed.AddRange(p.cboMICRPrinter.Items.Cast(Of String)())

@@ -14,6 +14,7 @@ Public Class FoodBenefitsRulesTests
     <InlineData(1001, "certification ends", "Maria", "2027-01-01..2027-01-31 2027-02-01..2027-02-28")>
     <InlineData(1001, "FI without package", "Mateo", "2027-01-01..2027-01-31 2027-03-01..2027-03-31")>
     <InlineData(1002, "rolling cycle, day 31", "Ana", "2026-12-15..2026-12-27")>
+    <InlineData(1001, "rolling cycle, day 31", "Mateo", "2027-01-28..2027-02-27 2027-02-28..2027-03-27")>
     Public Sub PeriodsAndUseDates(family As Integer, change As String, participant As String, periods As String)
         Using run As New ProgramRun(family, editData:=Edit(change))
             run.Main.OpenFoodBenefits()
@@ -66,6 +67,7 @@ Public Class FoodBenefitsRulesTests
     <Theory>
     <InlineData("milk limit lowered from February", "Mateo", "2027-01", "Food Package 'Child 1-4 years' - The package gives 16 a month under food rule 'Milk', more than its limit of 12.")>
     <InlineData("package replaced in December", "Maria", "2027-01 2027-02 2027-03", "Maria Elena Garcia: Dry beans 1 lb or peanut butter 18 oz under food rule 'Legumes' is over the limit of 1.00 item(s) for ")>
+    <InlineData("package replaced in December, FI 41004 on it", "Maria", "2027-01 2027-02 2027-03", "Maria Elena Garcia: Juice, 64 oz bottle under food rule 'Juice' is over the limit of 96.00 oz for ")>
     <InlineData("juice without limit", "Mateo", "2027-01 2027-02 2027-03", "")>
     Public Sub FoodRuleLimits(change As String, participant As String, months As String, alert As String)
         Using run As New ProgramRun(1001, editData:=Edit(change))
@@ -129,7 +131,9 @@ Public Class FoodBenefitsRulesTests
             Case "rolling cycle, day 31"
                 Return Sub(d)
                            d.Descendants("SystemParameter").Single(Function(p) p.@Name = "FI.FoodIssuanceCycle").@CharacterValue = "Rolling"
-                           d.Descendants("Family").Single(Function(f) f.@FFFamilyID = "1002").@FamilyFloatingDayToUse = "31"
+                           For Each family As XElement In d.Descendants("Family")
+                               family.@FamilyFloatingDayToUse = "31"
+                           Next
                        End Sub
             Case "eggs every month"
                 Return Sub(d)
@@ -150,6 +154,12 @@ Public Class FoodBenefitsRulesTests
                        End Sub
             Case "package replaced in December"
                 Return AddressOf FoodBenefitsSteps.ReplaceMariasPackageInDecember
+            Case "package replaced in December, FI 41004 on it"
+                ' FIs 41005 and 41006 of December stay on the old package, so their sequences are reissued.
+                Return Sub(d)
+                           FoodBenefitsSteps.ReplaceMariasPackageInDecember(d)
+                           d.Descendants("FI").Single(Function(f) f.@FI_Nr = "41004").@PRX_ID = "c1001000-0000-0000-0000-000000000021"
+                       End Sub
             Case "juice without limit"
                 Return Sub(d) ChildLimit(d, "06").@MaxConstraintNr = "0"
             Case Else

@@ -11,12 +11,17 @@ Imports FINode = TALMEBEX.Infrastructure.Control.WICFoodBenefitTreeview.TreeNode
 ''' </summary>
 Public Class FoodBenefitsViewTests
 
+    ''' <param name="user">A staff user; "supervisor without entries" has no "FD Issue Benefits" or "FD Food Package" rights.</param>
     <Theory>
     <InlineData("supervisor", True, True, True)>
+    <InlineData("supervisor without entries", True, False, True)>
     <InlineData("nutritionist", True, False, True)>
     <InlineData("clerk", False, False, False)>
     Public Sub TheViewOpensOnTheFamilyWithTheUsersRights(user As String, packagesChecked As Boolean, issueAllowed As Boolean, editAllowed As Boolean)
-        Using run As New ProgramRun(1001, user)
+        Using run As New ProgramRun(1001, user.Split(" "c)(0), editData:=Sub(d)
+                                                                             If user.EndsWith("without entries") Then d.Element("SecurityRights").Elements() _
+                                                                                 .Where(Function(r) r.@Stfp_ID.EndsWith("01") AndAlso (r.@UnitName = "FD Issue Benefits" OrElse r.@UnitName = "FD Food Package")).Remove()
+                                                                         End Sub)
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
 

@@ -38,14 +38,24 @@ End Module
 ''' </summary>
 Public Class InfrastructureRulesTests
 
+    ''' <summary>
+    ''' Maria's FI 41003, without a last use date, has a period of its own; Maria, without a birth
+    ''' date, comes last.
+    ''' </summary>
     <Theory>
     <InlineData(False)>
     <InlineData(True)>
     Public Sub TheTreeShowsEachCurrentFIOnceUnderItsPeriodParticipantAndPackage(byParticipant As Boolean)
-        Using run As New ProgramRun()
+        Using run As New ProgramRun(editData:=Sub(d)
+                                                  d.Descendants("FI").Single(Function(f) f.@FI_Nr = "41003").Attribute("LastUseDt").Remove()
+                                                  d.Descendants("FamilyMember").First().Attribute("BirthDtDate").Remove()
+                                              End Sub)
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
-            If byParticipant Then view.rdoParticipant.Checked = True
+            If byParticipant Then
+                view.rdoParticipant.Checked = True
+                Assert.Equal({"Mateo Garcia", "Sofia Garcia", "Maria Elena Garcia"}, view.treFI.Nodes.Cast(Of Node)().Select(Function(n) n.Text))
+            End If
 
             Assert.All(view.treFI.Nodes.Cast(Of Node)(), Sub(n) Assert.Equal(If(byParticipant, 2, 1), n.Category))
             Dim fiNodes As List(Of Node) = NodesOf(view, 4)
@@ -60,7 +70,7 @@ Public Class InfrastructureRulesTests
                 Assert.Null(top.Parent)
                 Assert.Equal(fi.PRX_ID.Value, DirectCast(package.Value, FIFoodPkg).PackageID)
                 Assert.Equal(fi.Part_ID.Value, DirectCast(participant.Value, FIParticipant).ID)
-                Assert.Equal(fi.FirstUseDtDate.Value.ToShortDateString() & " - " & fi.LastUseDtDate.Value.ToShortDateString(), period.Text)
+                Assert.Equal(fi.FirstUseDtDate.Value.ToShortDateString() & " - " & fi.LastUseDtDate.GetValueOrDefault().ToShortDateString(), period.Text)
                 Assert.Equal(fi.FoodItems.Count, n.Nodes.Cast(Of Node)().Count(Function(c) c.Category = 5))
             Next
 

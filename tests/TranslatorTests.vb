@@ -100,49 +100,57 @@ Public Class TranslatorTests
     End Sub
 
     ''' <summary>
-    ''' The server keeps the capture date in UTC; the screen gets it in local time, its date part
-    ''' from the UTC value, and the value as saved. Unchanged, the saved value goes back; changed or
-    ''' cleared, the screen's value does. A new image gets the signed-in staff person and the UTC
-    ''' time of the translation as its insert values.
+    ''' The server keeps the capture date in UTC; the screen gets it in local time (here five hours
+    ''' behind), its date part from the local value, and the value as saved. Unchanged, the saved
+    ''' value goes back; changed or cleared, the screen's value does. A new image gets the signed-in
+    ''' staff person and the UTC time of the translation as its insert values.
     ''' </summary>
     <Fact>
     Public Sub SignatureImagesConvertTheirDatesBetweenUTCAndLocalTime()
-        Using run As New ProgramRun()
-            Dim translator As IEntityTranslatorService = TranslatorOf(run)
-            Dim captured As New DateTimeOffset(2026, 12, 15, 2, 0, 0, TimeSpan.Zero)
-            Dim inserted As New Date(2026, 12, 15, 2, 5, 0, DateTimeKind.Utc)
-            Dim staff As New Guid("60000000-0000-0000-0000-000000000002")
-            Dim saved As New SignatureImage With {.ID = Guid.NewGuid(), .BFam_ID = Guid.NewGuid(), .CapturedImage = {1, 2}, .SPP_ID = Guid.NewGuid(), .UserText = "Maria",
-                .NoSignatureReasonCd = "MAIL", .PersonType = "Proxy", .InsertStfpId = staff, .InsertDt = inserted, .CaptureDt = captured}
+        Dim zone As String = Environment.GetEnvironmentVariable("TZ")
+        Environment.SetEnvironmentVariable("TZ", "America/New_York")
+        TimeZoneInfo.ClearCachedData()
+        Try
+            Using run As New ProgramRun()
+                Dim translator As IEntityTranslatorService = TranslatorOf(run)
+                Dim captured As New DateTimeOffset(2026, 12, 15, 2, 0, 0, TimeSpan.Zero)
+                Dim inserted As New Date(2026, 12, 15, 2, 5, 0, DateTimeKind.Utc)
+                Dim staff As New Guid("60000000-0000-0000-0000-000000000002")
+                Dim saved As New SignatureImage With {.ID = Guid.NewGuid(), .BFam_ID = Guid.NewGuid(), .CapturedImage = {1, 2}, .SPP_ID = Guid.NewGuid(), .UserText = "Maria",
+                    .NoSignatureReasonCd = "MAIL", .PersonType = "Proxy", .InsertStfpId = staff, .InsertDt = inserted, .CaptureDt = captured}
 
-            Dim shown As cSignatureImage = translator.Translate(Of cSignatureImage)(saved)
-            Assert.Equal(captured, shown.CaptureDt.Value)
-            Assert.Equal(TimeZoneInfo.Local.GetUtcOffset(captured.UtcDateTime), shown.CaptureDt.Value.Offset)
-            Assert.Equal(TimeSpan.Zero, shown.CaptureDtAsSaved.Value.Offset)
-            Assert.Equal(#12/15/2026#, shown.CaptureDtDate.Value)
-            Assert.Equal(inserted.ToLocalTime(), shown.LocalInsertDt)
-            Assert.Equal("Maria|MAIL|Proxy", String.Join("|", shown.UserText, shown.NoSignatureReasonCd, shown.PersonType))
-            Assert.Equal(saved.SPP_ID, shown.OriginalValues("SPP_ID"))
+                Dim shown As cSignatureImage = translator.Translate(Of cSignatureImage)(saved)
+                Assert.Equal(captured, shown.CaptureDt.Value)
+                Assert.Equal(TimeZoneInfo.Local.GetUtcOffset(captured.UtcDateTime), shown.CaptureDt.Value.Offset)
+                Assert.Equal(TimeSpan.Zero, shown.CaptureDtAsSaved.Value.Offset)
+                Assert.Equal(#12/14/2026#, shown.CaptureDtDate.Value)
+                Assert.Equal(inserted.ToLocalTime(), shown.LocalInsertDt)
+                Assert.Equal("Maria|MAIL|Proxy", String.Join("|", shown.UserText, shown.NoSignatureReasonCd, shown.PersonType))
+                Assert.Equal(saved.SPP_ID, shown.OriginalValues("SPP_ID"))
 
-            shown.isNew = False
-            Dim unchanged As SignatureImage = translator.Translate(Of SignatureImage)(shown)
-            Assert.Equal(TimeSpan.Zero, unchanged.CaptureDt.Value.Offset)
-            Assert.Equal(captured, unchanged.CaptureDt.Value)
-            Assert.Equal(staff, unchanged.InsertStfpId)
-            Assert.Equal(inserted, unchanged.InsertDt)
-            Assert.Equal(saved.CapturedImage, unchanged.CapturedImage)
+                shown.isNew = False
+                Dim unchanged As SignatureImage = translator.Translate(Of SignatureImage)(shown)
+                Assert.Equal(TimeSpan.Zero, unchanged.CaptureDt.Value.Offset)
+                Assert.Equal(captured, unchanged.CaptureDt.Value)
+                Assert.Equal(staff, unchanged.InsertStfpId)
+                Assert.Equal(inserted, unchanged.InsertDt)
+                Assert.Equal(saved.CapturedImage, unchanged.CapturedImage)
 
-            shown.CaptureDt = captured.AddHours(3).ToLocalTime()
-            Assert.Equal(captured.AddHours(3), translator.Translate(Of SignatureImage)(shown).CaptureDt.Value)
-            shown.CaptureDt = Nothing
-            Assert.False(translator.Translate(Of SignatureImage)(shown).CaptureDt.HasValue)
+                shown.CaptureDt = captured.AddHours(3).ToLocalTime()
+                Assert.Equal(captured.AddHours(3), translator.Translate(Of SignatureImage)(shown).CaptureDt.Value)
+                shown.CaptureDt = Nothing
+                Assert.False(translator.Translate(Of SignatureImage)(shown).CaptureDt.HasValue)
 
-            Dim before As Date = Date.UtcNow
-            Dim added As SignatureImage = translator.Translate(Of SignatureImage)(New cSignatureImage With {.ID = Guid.NewGuid(), .CaptureDt = Date.Now})
-            Assert.Equal(New Guid("60000000-0000-0000-0000-000000000001"), added.InsertStfpId)
-            Assert.Equal(DateTimeKind.Utc, added.InsertDt.Kind)
-            Assert.InRange(added.InsertDt, before, Date.UtcNow)
-        End Using
+                Dim before As Date = Date.UtcNow
+                Dim added As SignatureImage = translator.Translate(Of SignatureImage)(New cSignatureImage With {.ID = Guid.NewGuid(), .CaptureDt = Date.Now})
+                Assert.Equal(New Guid("60000000-0000-0000-0000-000000000001"), added.InsertStfpId)
+                Assert.Equal(DateTimeKind.Utc, added.InsertDt.Kind)
+                Assert.InRange(added.InsertDt, before, Date.UtcNow)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("TZ", zone)
+            TimeZoneInfo.ClearCachedData()
+        End Try
     End Sub
 
     <Fact>

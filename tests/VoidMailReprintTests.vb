@@ -117,6 +117,7 @@ Public Class VoidMailReprintTests
             OpenDialog(Of ReissueFIPopup)(run, view.llblReprint, Sub(p)
                 Dim g As DataGridView = p.grdFIsToReissue
                 Tick(g, RowOf(g, "41004"), p.chkReissue.Index, True)
+                ClickContent(g, RowOf(g, "41025"), p.txtFINumber.Index)
                 missingReason = p.lblBaseStatus.Text
                 printWhileMissing = p.btnPrint.Enabled
                 Pick(g, RowOf(g, "41004"), p.cboVoidCode.Index, "D")
@@ -284,9 +285,14 @@ Public Class VoidMailReprintTests
         grid.BeginEdit(False)
         DirectCast(grid.CurrentCell, IDataGridViewEditingCell).EditingCellFormattedValue = value
         grid.NotifyCurrentCellDirty(True)
+        ClickContent(grid, row, column)
+        grid.EndEdit()
+    End Sub
+
+    ''' <summary>Clicks the content of a cell, as the mouse does.</summary>
+    Private Shared Sub ClickContent(grid As DataGridView, row As Integer, column As Integer)
         GetType(DataGridView).GetMethod("OnCellContentClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
             .Invoke(grid, {New DataGridViewCellEventArgs(column, row)})
-        grid.EndEdit()
     End Sub
 
     ''' <summary>Picks a code in a combo-box cell's drop-down, then leaves the cell.</summary>

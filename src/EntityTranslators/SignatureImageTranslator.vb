@@ -174,8 +174,8 @@ Public Class SignatureImageTranslator
             retVal.CaptureDt = value.CaptureDt.Value.ToLocalTime
             ' Keeps the server value unconverted for the comparison in BusinessToService.
             retVal.CaptureDtAsSaved = value.CaptureDt.Value
-            ' Takes the date part of the UTC value, not of the local time shown in CaptureDt.
-            retVal.CaptureDtDate = value.CaptureDt.Value.Date
+            ' Takes the date part of the local time shown in CaptureDt.
+            retVal.CaptureDtDate = retVal.CaptureDt.Value.Date
         Else
             retVal.CaptureDt = value.CaptureDt
             retVal.CaptureDtAsSaved = value.CaptureDt
