@@ -101,9 +101,9 @@ Namespace ClinicServicesDataModule.Services
                     Dim verified As Boolean = package.VerifyFoodPackage(participant, New ClientList(Of Alert), profile, firstUseDt, firstUseDt.AddMonths(1).AddDays(-1))
                     package.VerifiedIn = verified
 
-                    Dim code As String = If(package.Name, String.Empty)
-                    If Not results.ContainsKey(code) Then results.Add(code, New Dictionary(Of Date, Boolean))
-                    Dim byDate As Dictionary(Of Date, Boolean) = results(code)
+                    Dim packageName As String = If(package.Name, String.Empty)
+                    If Not results.ContainsKey(packageName) Then results.Add(packageName, New Dictionary(Of Date, Boolean))
+                    Dim byDate As Dictionary(Of Date, Boolean) = results(packageName)
                     Dim begin As Date = package.EffectiveBegDt.Date
                     byDate(begin) = verified AndAlso (Not byDate.ContainsKey(begin) OrElse byDate(begin))
                 Next
