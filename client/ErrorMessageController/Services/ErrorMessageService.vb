@@ -13,7 +13,7 @@ Namespace ErrorMessageController.Services
         Public Function GetErrorMessage(ByVal id As Integer) As cErrorMessage Implements IErrorMessageService.GetErrorMessage
             Dim row As XElement = SystemAdminServer.GetErrorMessage(id)
             If row Is Nothing Then
-                Return New cErrorMessage() With {.PublicErrorCd = id, .PublicErrorDc = "Message " & id.ToString() & " is not defined.", .MessageBoxType = 16}
+                Return New cErrorMessage() With {.PublicErrorCd = id, .PublicErrorDc = "Message " & id.ToString() & " is not defined.", .MessageBoxType = MessageBoxIcon.Error}
             End If
             Return XmlEntityMapper.Read(Of cErrorMessage)(row)
         End Function
