@@ -198,7 +198,7 @@ Public Class DetailHistoryPrinterTests
             run.Main.OpenFoodBenefits()
             Dim view As FoodBenefitsFIView = run.View(Of FoodBenefitsFIView)()
             view.chkMailed.Checked = False
-            Dim ticked As Integer = view.treFI.CategoricalNodes(4).Cast(Of TreeNode)().Count(Function(n) n.Checked)
+            Dim ticked As Integer = view.treFI.CategoricalNodes(FILevel).Cast(Of TreeNode)().Count(Function(n) n.Checked)
             Dim before As List(Of String) = ProgramRun.PdfFiles()
             view.btnPrint.PerformClick()
             Application.DoEvents()
