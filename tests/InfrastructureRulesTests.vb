@@ -76,8 +76,8 @@ Public Class InfrastructureRulesTests
 
             ' Every FI of the current participants, new ones included, except those replaced by a
             ' reprint.
-            Dim left As String() = {"41013", "41022", "41026"}
-            Dim expected As List(Of cFI) = FamilyOf(run).CurrentParticipants.SelectMany(Function(p) p.cFIList).Where(Function(f) Not left.Contains(f.FI_Nr)).ToList()
+            Dim replaced As String() = {"41013", "41022", "41026"}
+            Dim expected As List(Of cFI) = FamilyOf(run).CurrentParticipants.SelectMany(Function(p) p.cFIList).Where(Function(f) Not replaced.Contains(f.FI_Nr)).ToList()
             Assert.Contains(expected, Function(f) f.isNew)
             Assert.Equal(expected.OrderBy(Function(f) f.ID), fiNodes.Select(Function(n) DirectCast(n.Value, cFI)).OrderBy(Function(f) f.ID))
         End Using
