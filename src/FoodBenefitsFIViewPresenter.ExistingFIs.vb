@@ -271,10 +271,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
                         ' The period date is the family day in the instrument's first-use
                         ' month. For example, first use in month 3 with floating day 15 gives
                         ' day 15 of month 3. A day past the month's end gives its last day.
-                        Dim calculatedNonMonetarilyApart As New DateTime(myfi.FirstUseDt.Value.Year, myfi.FirstUseDt.Value.Month, Math.Min(_derivedFamilyDayToUse, Date.DaysInMonth(myfi.FirstUseDt.Value.Year, myfi.FirstUseDt.Value.Month)))
+                        Dim periodFirstUseDate As New DateTime(myfi.FirstUseDt.Value.Year, myfi.FirstUseDt.Value.Month, Math.Min(_derivedFamilyDayToUse, Date.DaysInMonth(myfi.FirstUseDt.Value.Year, myfi.FirstUseDt.Value.Month)))
                         'check to see if these are already participants in the block list, if not put them there
-                        If (myfi.VoidReasonCd Is Nothing OrElse String.IsNullOrEmpty(myfi.VoidReasonCd.Trim)) AndAlso Not IsBlockedParticipantIssuancePeriod(member.ID, calculatedNonMonetarilyApart) Then
-                            _preventIssuanceTracker.Add(New BlockedParticipantIssuancePeriod(member.ID, calculatedNonMonetarilyApart))
+                        If (myfi.VoidReasonCd Is Nothing OrElse String.IsNullOrEmpty(myfi.VoidReasonCd.Trim)) AndAlso Not IsBlockedParticipantIssuancePeriod(member.ID, periodFirstUseDate) Then
+                            _preventIssuanceTracker.Add(New BlockedParticipantIssuancePeriod(member.ID, periodFirstUseDate))
                         End If
                     End If
                 End If
