@@ -125,7 +125,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
     ''' </summary>
     Friend Function AddNewFIs(ByRef part As cParticipant, ByVal selectedOverride As Boolean, ByVal selectedOriginal As Boolean) As ClientList(Of cFI)
         Dim newfis As ClientList(Of cFI) = New ClientList(Of cFI)
-        Dim nfis As List(Of Date) = New List(Of Date)
+        Dim monthsConsidered As List(Of Date) = New List(Of Date)
         Dim fapplied As Integer
         Dim nfirstused As Date
         'If FamilyDayToUse has not been Set, set it from Today's date
@@ -153,7 +153,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                 nfirstused = New Date(Today.Year, Today.Month, fapplied)
             End If
         End If
-        newfis = AddNewFIsForParticipant(part, nfirstused, nfis, _alerts, selectedOverride, selectedOriginal)
+        newfis = AddNewFIsForParticipant(part, nfirstused, monthsConsidered, _alerts, selectedOverride, selectedOriginal)
 
         Return newfis
     End Function
