@@ -463,11 +463,11 @@ Partial Public Class FoodBenefitsFIViewPresenter
             Dim collFI_NO_Sig_CodeList As ClientList(Of cCode)
             collFI_NO_Sig_CodeList = _codeService.GetCodeList(cCode.TableReferenceType.FI_WITHOUT_SIGNATURE, False).cCodeList
 
-            Dim params5 As New Hashtable
-            params5.Add("Status", "A")
+            Dim params As New Hashtable
+            params.Add("Status", "A")
             ' Only active codes are returned. The list is rebuilt on every read and is not cached
             ' like the mail and proration reason lists.
-            collFI_NO_Sig_CodeList.FindIntheList(params5, FI_NO_Sig_CodesActive)
+            collFI_NO_Sig_CodeList.FindIntheList(params, FI_NO_Sig_CodesActive)
 
             Return FI_NO_Sig_CodesActive
         End Get
