@@ -236,8 +236,8 @@ Partial Public Class FoodBenefitsFIViewPresenter
                 ' when NumberofDaysBeforeArchivingFI is above zero and more days than that have
                 ' passed since first use. For example, with 90, an FI first used 91 days ago is
                 ' skipped.
-                If fi.FirstUseDtDate.HasValue Then firstuse = CDate(fi.FirstUseDtDate.Value.Date)
-                If fi.LastUseDtDate.HasValue Then lastuse = CDate(fi.LastUseDtDate.Value.Date)
+                If fi.FirstUseDtDate.HasValue Then firstuse = fi.FirstUseDtDate.Value.Date
+                If fi.LastUseDtDate.HasValue Then lastuse = fi.LastUseDtDate.Value.Date
                 'Archive FIs that have Archiving Period set
                 If Not fi.FirstUseDt Is Nothing AndAlso CInt(DateDiff(DateInterval.Day, firstuse, System.DateTime.Today)) > NumberofDaysBeforeArchivingFI AndAlso NumberofDaysBeforeArchivingFI > 0 Then
                     'Archive fis matching this datetime to keep it from showing on screen.  This is done virtually.
@@ -259,7 +259,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                         ' The key is the first-use yyyyMMdd number times 10^8 plus the last-use
                         ' yyyyMMdd number, so FIs share a key, and fall into one issuance group,
                         ' only when their first and last use dates are the same.
-                        Dim periodmonth As Long = CLng(Convert.ToInt64(firstuse.ToString("yyyyMMdd")) * 100000000 + Convert.ToInt64(lastuse.ToString("yyyyMMdd")))
+                        Dim periodmonth As Long = Convert.ToInt64(firstuse.ToString("yyyyMMdd")) * 100000000 + Convert.ToInt64(lastuse.ToString("yyyyMMdd"))
                         Dim periodstring As String = firstuse.ToShortDateString & " - " & lastuse.ToShortDateString
                         'Loop through the issuance first to find out if there is a matching timeperiod, if yes, add the participant to the existing issuance timeperiod
                         Dim issuanceadded As Boolean = False

@@ -482,12 +482,12 @@ Partial Public Class FoodBenefitsFIViewPresenter
       For Each fr As FIFoodQty In fi.FoodItems
         ' Items with a zero quantity get no line on the check.
         If fr.ItemQuantity > 0 Then
-          Dim cl As New cPrintedCheckLineItem(CInt(fr.ItemQuantity), fr.FIDescription)
+          Dim cl As New cPrintedCheckLineItem(fr.ItemQuantity, fr.FIDescription)
           If fr.OptionalFood IsNot Nothing Then
             If fr.OptFoodEquivalency.HasValue Then
               ' Quantity times equivalency is narrowed to Int16 with banker's rounding, so 3 × 1.5
               ' = 4.5 prints as 4, and results above 32767 overflow.
-              Dim amt As Int16 = CDec(CInt(fr.ItemQuantity) * fr.OptFoodEquivalency.Value)
+              Dim amt As Int16 = fr.ItemQuantity * fr.OptFoodEquivalency.Value
               fr.OptionalFood.FIDescription = amt.ToString & " " & fr.OptionalFood.FIDescription
             End If
             ' The optional food rides on the main line with quantity 0; its amount is carried in
