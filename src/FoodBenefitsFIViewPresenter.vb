@@ -100,7 +100,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
         Get
             ' Any nonzero permission level grants the override, not only the highest level. The
             ' permission is evaluated again on every read and is not cached.
-            Return (Me.GetExecutePermissionLevel("FD ReIssuance Current Proration Override") <> 0)
+            Return (Me.GetExecutePermissionLevel("FD ReIssuance Current Proration Override") <> TALMEBEX.Infrastructure.Interface.Level.UnAuthorized)
         End Get
     End Property
 
