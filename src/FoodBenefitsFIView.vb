@@ -511,14 +511,14 @@ Public Class FoodBenefitsFIView
     Private Sub treFI_AfterCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treFI.AfterCheck
 
         ' Only the FI groups are built with CheckBox = True, so the node value here is a cFI.
-        Dim _fiID As cFI = CType(CType(e.Node, Infrastructure.Control.WICFoodBenefitTreeview.TreeNode).Value, cFI)
+        Dim _fi As cFI = CType(CType(e.Node, Infrastructure.Control.WICFoodBenefitTreeview.TreeNode).Value, cFI)
 
         ' FIsToPrint is kept in step with the FI checkboxes here. Printing reads the list, not the
         ' tree.
         If e.Node.Checked Then
-            _presenter.FIsToPrint.Add(_fiID)
+            _presenter.FIsToPrint.Add(_fi)
         ElseIf _presenter.FIsToPrint.Count > 0 Then
-            _presenter.FIsToPrint.Remove(_fiID)
+            _presenter.FIsToPrint.Remove(_fi)
         End If
 
         'Perform validation
@@ -663,11 +663,11 @@ Public Class FoodBenefitsFIView
                 MailBoxCheckedOK = False
             Else
                 ' The mailed reason code is copied onto every FI queued for printing.
-                Dim _name As String = cboReason.SelectedValue.ToString
+                Dim _reasonCd As String = cboReason.SelectedValue.ToString
 
                 For Each fi As cFI In _presenter.FIsToPrint
                     fi.MailedIn = True
-                    fi.CheckMailedRsnCd = _name
+                    fi.CheckMailedRsnCd = _reasonCd
                 Next
             End If
         End If
@@ -692,10 +692,10 @@ Public Class FoodBenefitsFIView
                 OverrideBoxCheckedOK = False
             Else
                 ' The override reason code is copied onto every FI queued for printing.
-                Dim _name As String = cboOverrideReason.SelectedValue.ToString
+                Dim _reasonCd As String = cboOverrideReason.SelectedValue.ToString
 
                 For Each fi As cFI In _presenter.FIsToPrint
-                    fi.ProrationOverrideCd = _name
+                    fi.ProrationOverrideCd = _reasonCd
                 Next
             End If
         End If
@@ -711,7 +711,7 @@ Public Class FoodBenefitsFIView
         Dim _overrideValid As Boolean = True
         Dim _originalValid As Boolean = True
         Dim _mailValid As Boolean = True
-        Dim _htmlWarning As Boolean = False
+        Dim _selectValid As Boolean = False
 
         If rdoOverrideProration.Checked AndAlso grpNewIssuance.Visible AndAlso grpNewIssuance.Enabled AndAlso cboOverrideReason.SelectedIndex <= 0 Then
             _overrideValid = False
@@ -735,15 +735,15 @@ Public Class FoodBenefitsFIView
         'Make sure one of the treeview checkboxes are selected
         For Each _node As Infrastructure.Control.WICFoodBenefitTreeview.TreeNode In treFI.CategoricalNodes(FILevelToSee.FI)
             If _node.Checked Then
-                _htmlWarning = _node.Checked
+                _selectValid = _node.Checked
                 Exit For
             End If
         Next
         'Set validation
-        If Not _htmlWarning Then _valid = False
+        If Not _selectValid Then _valid = False
 
         ' Screen errors are refreshed on every call, whether or not the result is valid.
-        _presenter.ShowScreenErrors(_overrideValid, _originalValid, _mailValid, _htmlWarning)
+        _presenter.ShowScreenErrors(_overrideValid, _originalValid, _mailValid, _selectValid)
 
         Return _valid
 
@@ -1076,10 +1076,10 @@ Public Class FoodBenefitsFIView
     End Function
 
     Private Sub MarkFIsDisabled()
-        Dim newFis As Collection = treFI.CategoricalNodes(FILevelToSee.FI)
+        Dim fiNodes As Collection = treFI.CategoricalNodes(FILevelToSee.FI)
 
         '   set enabled to false for all FIs.  This is to reset the screen to updateable by default.
-        For Each node As Infrastructure.Control.WICFoodBenefitTreeview.TreeNode In newFis
+        For Each node As Infrastructure.Control.WICFoodBenefitTreeview.TreeNode In fiNodes
             ' Each property is assigned only when its value has to change.
             If node.Enabled Then
                 node.Enabled = False
