@@ -213,8 +213,7 @@ Public Class FoodBenefitsFIView
         _mailedAccessible = _canEdit
 
         'Check whether the user may add food packages
-        Dim _pkgViewName As String = "FD Food Package"
-        Dim _pkgAccessItem As IUnitAccess = _presenter.SetSecurity(_pkgViewName)
+        Dim _pkgAccessItem As IUnitAccess = _presenter.SetSecurity("FD Food Package")
         ' Adding food packages is governed by the "FD Food Package" security entry, not this
         ' view's.
         _changePkgAccessible = _pkgAccessItem IsNot Nothing AndAlso _pkgAccessItem.CanAdd
@@ -554,8 +553,7 @@ Public Class FoodBenefitsFIView
                             'New Fi selected - do nothing
                         Else
 
-                            Dim _checkedFI As cFI = CType(currentNode.Value, cFI)
-                            _presenter.CurrentFI = _checkedFI
+                            _presenter.CurrentFI = CType(currentNode.Value, cFI)
 
                             ' The flag is saved and restored rather than cleared, so tree events
                             ' raised while the popup is open are ignored and the prior state comes
@@ -570,8 +568,7 @@ Public Class FoodBenefitsFIView
                         ' at all.
                         e.Cancel = True
                     Case FILevelToSee.PARTICIPANT
-                        Dim _checkedPart As FIParticipant = CType(currentNode.Value, FIParticipant)
-                        _presenter.CurrentParticipant = _checkedPart.TheParticipant
+                        _presenter.CurrentParticipant = CType(currentNode.Value, FIParticipant).TheParticipant
 
                         Dim tempCallingCancel As Boolean = _autoSelectedTreeNodes
                         _autoSelectedTreeNodes = True
