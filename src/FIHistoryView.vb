@@ -109,7 +109,7 @@ Imports Microsoft.Practices.ObjectBuilder
                 ' The index comes from AllParticipants, not the sorted loop order, so GetFIList
                 ' and the grid name get the participant's position in that list whatever the
                 ' display order.
-                Dim i As Integer = _presenter.Data.AllParticipants.IndexOf(CType(part, cParticipant))
+                Dim i As Integer = _presenter.Data.AllParticipants.IndexOf(part)
 
                 newgrid = New WICDataGridView
 
