@@ -150,9 +150,7 @@ Public Class FIDetailPopupPresenter
 #Region "Friend Functions"
 
     Friend Function MyLocalAgencyClinic(ByVal id As Guid) As String
-        Dim la As String = String.Empty
-        la = _localAgencyService.GetClinicIDLAIDClinicName(id)
-        Return la
+        Return _localAgencyService.GetClinicIDLAIDClinicName(id)
     End Function
 
     Friend Function MyCodeDescription(ByVal codeType As Integer, ByVal code As String) As String
@@ -168,9 +166,7 @@ Public Class FIDetailPopupPresenter
     End Function
 
     Friend Function GetUserID(ByVal id As Guid) As String
-        Dim user As String = String.Empty
-        user = _userService.GetUserNameByStaffPersonID(id).UserID
-        Return user
+        Return _userService.GetUserNameByStaffPersonID(id).UserID
     End Function
 
 
