@@ -6,6 +6,7 @@ Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
 Imports Microsoft.Practices.ObjectBuilder
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 Imports System.Text
+Imports TALMEBEX.CodeController.Interface.BusinessEntities
 
 Partial Public Class FIDetailPopup
     Inherits BaseClass_Simple_Popup
@@ -117,7 +118,7 @@ Partial Public Class FIDetailPopup
         Else
             lblLastDateToUseValue.Text = String.Empty
         End If
-        lblOverrideReasonValue.Text = _presenter.MyCodeDescription(112, FI.ProrationOverrideCd)
+        lblOverrideReasonValue.Text = _presenter.MyCodeDescription(cCode.TableReferenceType.PRORATION_OVERRIDE_REASON, FI.ProrationOverrideCd)
         lblFISequenceNoValue.Text = FI.FISeqNr.ToString
         If FI.MailedIn Then
             lblMailedIndicatorValue.Text = "Yes"
@@ -129,7 +130,7 @@ Partial Public Class FIDetailPopup
         Else
             lblCreateDateValue.Text = String.Empty
         End If
-        lblMailedReasonValue.Text = _presenter.MyCodeDescription(86, FI.CheckMailedRsnCd)
+        lblMailedReasonValue.Text = _presenter.MyCodeDescription(cCode.TableReferenceType.FI_MAIL_TO_STFP, FI.CheckMailedRsnCd)
         If FI.BankExtractDt.HasValue Then
             lblBankExtractDateValue.Text = FI.BankExtractDt.Value.DateTime.ToShortDateString
         Else
@@ -251,7 +252,7 @@ Partial Public Class FIDetailPopup
         Else
             lblReissuedToVendorValue.Text = "No"
         End If
-        lblVoidCodeValue.Text = _presenter.MyCodeDescription(59, FI.VoidReasonCd)
+        lblVoidCodeValue.Text = _presenter.MyCodeDescription(cCodeTypes.VoidReason, FI.VoidReasonCd)
         lblOriginalFINumberValue.Text = FI.OriginalFINr
         If FI.RebateProcDt.HasValue Then
             lblRebateProcessedDateValue.Text = FI.RebateProcDt.Value.DateTime.ToShortDateString

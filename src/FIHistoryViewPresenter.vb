@@ -2,6 +2,7 @@ Imports Microsoft.Practices.CompositeUI
 Imports TALMEBEX.ClinicServicesDataModule.Interface.BusinessEntities
 Imports TALMEBEX.Infrastructure.Interface.BusinessEntities
 Imports TALMEBEX.ClinicServicesDataModule.Interface.Services
+Imports TALMEBEX.CodeController.Interface.BusinessEntities
 
 Public Class FIHistoryViewPresenter
     Inherits CSViewModule.ClinicServicePresenter(Of IFIHistoryView)
@@ -132,7 +133,7 @@ Public Class FIHistoryViewPresenter
     Private Sub setVoidCode(ByVal list As ClientList(Of cFI))
         For Each fi As cFI In list
             ' FIs with no void reason code get an empty description.
-            fi.VoidReasonDisplay = Me.CodeDescription(59, fi.VoidReasonCd)
+            fi.VoidReasonDisplay = Me.CodeDescription(cCodeTypes.VoidReason, fi.VoidReasonCd)
         Next
     End Sub
 
