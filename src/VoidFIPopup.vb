@@ -94,13 +94,13 @@ Public Class VoidFIPopup
         ' The popup is not top level, so this targets the hosting form.
         MyBase.ParentForm.ControlBox = False
 
-        Dim cellStyle1 As New DataGridViewCellStyle
-        cellStyle1.Alignment = DataGridViewContentAlignment.MiddleCenter
-        cellStyle1.BackColor = Color.MidnightBlue
-        cellStyle1.Font = New Font("Tahoma", 8, FontStyle.Bold)
-        cellStyle1.ForeColor = Color.WhiteSmoke
-        cellStyle1.WrapMode = DataGridViewTriState.False
-        grdFIsToVoid.ColumnHeadersDefaultCellStyle = cellStyle1
+        Dim headerStyle As New DataGridViewCellStyle
+        headerStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+        headerStyle.BackColor = Color.MidnightBlue
+        headerStyle.Font = New Font("Tahoma", 8, FontStyle.Bold)
+        headerStyle.ForeColor = Color.WhiteSmoke
+        headerStyle.WrapMode = DataGridViewTriState.False
+        grdFIsToVoid.ColumnHeadersDefaultCellStyle = headerStyle
 
     End Sub
 
@@ -161,7 +161,7 @@ Public Class VoidFIPopup
 #Region "Control Events"
 
 
-    Private Sub grdFIsToMark_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdFIsToVoid.CellContentClick
+    Private Sub grdFIsToVoid_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdFIsToVoid.CellContentClick
 
         If e.ColumnIndex = chkVoid.Index Then
             btnClose.Enabled = False
@@ -214,7 +214,7 @@ Public Class VoidFIPopup
 
             ' Read before DataSource is replaced, since rebinding resets the selection; an
             ' inactive or missing current code falls back to the first entry.
-            Dim cboVoidCode As cCode = combo.SelectedItem
+            Dim currentCode As cCode = combo.SelectedItem
 
             combo.DisplayMember = "LongDc"
             combo.ValueMember = "AssignedCd"
@@ -227,8 +227,8 @@ Public Class VoidFIPopup
                 combo.DataSource = activeVoidReasonCodes
             End If
 
-            If cboVoidCode IsNot Nothing AndAlso cboVoidCode.Status = "A" Then
-                combo.SelectedItem = cboVoidCode
+            If currentCode IsNot Nothing AndAlso currentCode.Status = "A" Then
+                combo.SelectedItem = currentCode
             Else
                 combo.SelectedIndex = 0
             End If
@@ -281,21 +281,21 @@ Public Class VoidFIPopup
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
 
-        Dim myWorkValue As Boolean = True
+        Dim allValid As Boolean = True
 
         Dim myFI As cFI
         For Each myFI In _presenter.VoidableFIs
             If myFI.SelectedToVoid Then
                 ' Stops at the first failure. With nothing ticked this stays True and the voiding
                 ' call still runs.
-                myWorkValue = _presenter.Validate(myFI)
-                If myWorkValue = False Then
+                allValid = _presenter.Validate(myFI)
+                If allValid = False Then
                     Exit For
                 End If
             End If
         Next
 
-        If myWorkValue = True Then
+        If allValid = True Then
 
             'Disable button control to make sure it isn't 'click-happy'
             btnClose.Enabled = False
