@@ -50,7 +50,7 @@ Public Class VoidFIPopup
 
     ''' <summary>
     ''' Usually you wouldn't make the view have a dependency on the model object like this.
-    ''' But the booking services in this application ar eonstomplated to be more deeply
+    ''' But the booking services in this application are contemplated to be more deeply
     ''' entrenched with special "editing" correctness tests than is convenient to work through
     ''' the device of a "Model" object at the presenter level.  Nevertheless one elects not
     ''' to make this a custom data object or, alternatively, pass the whole FI factor through
