@@ -60,15 +60,15 @@ Public Class MailedPopup
         MyBase.OnLoad(e)
         Me.ParentForm.ControlBox = False
 
-        Dim newFont As DataGridViewCellStyle = New DataGridViewCellStyle
+        Dim headerStyle As DataGridViewCellStyle = New DataGridViewCellStyle
 
-        newFont.Alignment = DataGridViewContentAlignment.MiddleCenter
-        newFont.BackColor = Color.MidnightBlue
-        newFont.Font = New Font("Tahoma", 8, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
-        newFont.ForeColor = Color.WhiteSmoke
-        newFont.WrapMode = DataGridViewTriState.[False]
+        headerStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+        headerStyle.BackColor = Color.MidnightBlue
+        headerStyle.Font = New Font("Tahoma", 8, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
+        headerStyle.ForeColor = Color.WhiteSmoke
+        headerStyle.WrapMode = DataGridViewTriState.[False]
 
-        grdFIsToMark.ColumnHeadersDefaultCellStyle = newFont
+        grdFIsToMark.ColumnHeadersDefaultCellStyle = headerStyle
     End Sub
 
     Public Sub BindData() Implements IMailedPopup.BindData
