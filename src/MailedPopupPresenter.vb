@@ -81,9 +81,9 @@ Public Class MailedPopupPresenter
             allCodes = MailReasonCodes
             Dim activeCodes As ClientList(Of cCode)
             activeCodes = New ClientList(Of cCode)
-            Dim results As Hashtable = New Hashtable
-            results.Add("Status", "A")
-            allCodes.FindIntheList(results, activeCodes)
+            Dim conditions As Hashtable = New Hashtable
+            conditions.Add("Status", "A")
+            allCodes.FindIntheList(conditions, activeCodes)
             Return activeCodes
         End Get
 
@@ -119,14 +119,14 @@ Public Class MailedPopupPresenter
     ''' </summary>
     Friend Function Validate(ByRef item As cFI) As Boolean
         'Validating the object using the entlib validation
-        Dim _errorService As IErrorMessageService = WorkItem.Services.Get(Of IErrorMessageService)(True)
+        Dim errorService As IErrorMessageService = WorkItem.Services.Get(Of IErrorMessageService)(True)
         Dim errorLog As New ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage)
 
         Dim results As ValidationResults = Validation.Validate(item)
         Dim errorCount As Byte = Byte.MinValue
         ' Each result must be a WICValidationResult whose Message is a numeric error id.
         For Each validationResult As WICValidationResult In results
-            Dim publicResult As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = _errorService.GetErrorMessage(Convert.ToInt32(validationResult.Message))
+            Dim publicResult As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorService.GetErrorMessage(Convert.ToInt32(validationResult.Message))
             publicResult.PublicErrorDc = String.Format(publicResult.PublicErrorDc, validationResult.Parameters)
             View.SetStatusBarError(publicResult)
             errorCount += CType(1, Byte)
