@@ -139,7 +139,7 @@ Public Class ReissueFIPopup
 
     End Sub
 
-    Private Sub grdFIsToVoid_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdFIsToReissue.CellEndEdit
+    Private Sub grdFIsToReissue_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles grdFIsToReissue.CellEndEdit
 
         Dim aFI As cFI = CType(grdFIsToReissue.Rows(grdFIsToReissue.CurrentRow.Index).DataBoundItem, cFI)
         Dim value As Object
@@ -200,14 +200,14 @@ Public Class ReissueFIPopup
             'GREAT IDEA!!!!!  Lets do some dataGridView Stuff!!! 3 Hours
             If (cboVoidCodes.SelectedValue <> _holdVoidAllReason) AndAlso (cboVoidCodes.SelectedIndex <> 0) Then
                 _holdVoidAllReason = CStr(cboVoidCodes.SelectedValue)
-                Dim z As Integer = Me.grdFIsToReissue.RowEditing
+                Dim holdRowEditing As Integer = Me.grdFIsToReissue.RowEditing
                 ' Only rows ticked for reprint take the bulk reason; unticked rows keep theirs.
                 For Each row As cFI In Me._presenter.ReprintableFIs
                     If row.SelectedToReprint Then
                         row.VoidReasonCd = _holdVoidAllReason
                     End If
                 Next
-                Me.grdFIsToReissue.RowEditing = z
+                Me.grdFIsToReissue.RowEditing = holdRowEditing
                 Dim aFI As cFI = CType(grdFIsToReissue.Rows(grdFIsToReissue.CurrentRow.Index).DataBoundItem, cFI)
                 _presenter.Validate(aFI)
                 grdFIsToReissue.Invalidate()
