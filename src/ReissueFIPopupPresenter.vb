@@ -97,9 +97,9 @@ Public Class ReissueFIPopupPresenter
                 Next
                 Dim activeCodes As ClientList(Of cCode)
                 activeCodes = New ClientList(Of cCode)
-                Dim results As Hashtable = New Hashtable
-                results.Add("Status", "A")
-                allCodes.FindIntheList(results, activeCodes)
+                Dim conditions As Hashtable = New Hashtable
+                conditions.Add("Status", "A")
+                allCodes.FindIntheList(conditions, activeCodes)
                 _activeVoidReasonCodes = activeCodes
             End If
             Return _activeVoidReasonCodes
@@ -122,9 +122,9 @@ Public Class ReissueFIPopupPresenter
                 Next
                 Dim activeCodes As ClientList(Of cCode)
                 activeCodes = New ClientList(Of cCode)
-                Dim results As Hashtable = New Hashtable
-                results.Add("Status", "A")
-                allCodes.FindIntheList(results, activeCodes)
+                Dim conditions As Hashtable = New Hashtable
+                conditions.Add("Status", "A")
+                allCodes.FindIntheList(conditions, activeCodes)
                 _activeVoidAllReasonCodes = activeCodes
             End If
             Return _activeVoidAllReasonCodes
@@ -169,7 +169,7 @@ Public Class ReissueFIPopupPresenter
     ''' </summary>
     Friend Function Validate(ByRef item As cFI) As Boolean
         'Validating the object using the entlib validation
-        Dim _errorService As IErrorMessageService = WorkItem.Services.Get(Of IErrorMessageService)(True)
+        Dim errorService As IErrorMessageService = WorkItem.Services.Get(Of IErrorMessageService)(True)
         Dim errorLog As New ClientList(Of ErrorMessageController.Interface.BusinessEntities.cErrorMessage)
 
         Dim results As ValidationResults = Validation.Validate(item)
@@ -178,7 +178,7 @@ Public Class ReissueFIPopupPresenter
         ' id, and Convert.ToInt32 throws if it is not a number. Parameters fill the placeholders
         ' in the message text.
         For Each validationResult As WICValidationResult In results
-            Dim publicResult As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = _errorService.GetErrorMessage(Convert.ToInt32(validationResult.Message))
+            Dim publicResult As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorService.GetErrorMessage(Convert.ToInt32(validationResult.Message))
             publicResult.PublicErrorDc = String.Format(publicResult.PublicErrorDc, validationResult.Parameters)
             View.SetStatusBarError(publicResult)
             errorCount += CType(1, Byte)
@@ -197,7 +197,7 @@ Public Class ReissueFIPopupPresenter
             ' Message 10216 is shown when any FI is selected, but it does not count as an error,
             ' and the method still returns True.
             If personSelected Then
-                Dim oError As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = _errorService.GetErrorMessage(10216)
+                Dim oError As ErrorMessageController.Interface.BusinessEntities.cErrorMessage = errorService.GetErrorMessage(10216)
                 View.SetStatusBarError(oError)
             Else
                 View.SetStatusBarError(Nothing)
