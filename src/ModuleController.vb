@@ -152,14 +152,14 @@ Public Class ModuleController
         smartPartInfo.Title = "Reprint FI"
 
         'create reprint popup and populate with fis to reprint
-        Dim voidFIPopupView As ReissueFIPopup = Me.WorkItem.SmartParts.AddNew(Of ReissueFIPopup)()
-        voidFIPopupView.ReprintableFIs = e.Data
+        Dim reissueFIPopupView As ReissueFIPopup = Me.WorkItem.SmartParts.AddNew(Of ReissueFIPopup)()
+        reissueFIPopupView.ReprintableFIs = e.Data
 
         'add view to window and show
-        Me.WorkItem.Workspaces("ModalWindows").Show(voidFIPopupView, smartPartInfo)
+        Me.WorkItem.Workspaces("ModalWindows").Show(reissueFIPopupView, smartPartInfo)
 
         'remove view
-        Me.WorkItem.SmartParts.Remove(voidFIPopupView)
+        Me.WorkItem.SmartParts.Remove(reissueFIPopupView)
     End Sub
 
     ''' <summary>
