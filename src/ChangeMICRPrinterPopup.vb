@@ -64,8 +64,7 @@ Public Class ChangeMICRPrinterPopup
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        Dim newPrinter As String = cboMICRPrinter.Text
-        _presenter.SaveMICRPrinter(newPrinter)
+        _presenter.SaveMICRPrinter(cboMICRPrinter.Text)
 
         Close()
     End Sub

@@ -59,9 +59,7 @@ Public Class ChangeMICRPrinterPopupViewPresenter
     Public Function GetAppSettings() As cApplicationSettings
         Dim appCache As CacheManager
         appCache = CacheFactory.GetCacheManager("AppSettings")
-        Dim appSettings As cApplicationSettings
 
-        appSettings = appCache.GetData("Data")
-        Return appSettings
+        Return appCache.GetData("Data")
     End Function
 End Class
