@@ -39,8 +39,7 @@ Public Class FIDatasetTranslator
     Protected Overrides Function ServiceToBusiness(ByVal service As IEntityTranslatorService, ByVal value As FIDatasetEntity) As cFIDatasetEntity
         Dim retVal As New cFIDatasetEntity
         If value.FIList IsNot Nothing Then
-            Dim theFIList() As cFIDatasetFI = service.Translate(Of cFIDatasetFI())(value.FIList)
-            retVal.cFIList = New ClientList(Of cFIDatasetFI)(theFIList)
+            retVal.cFIList = New ClientList(Of cFIDatasetFI)(service.Translate(Of cFIDatasetFI())(value.FIList))
         End If
         Return retVal
     End Function

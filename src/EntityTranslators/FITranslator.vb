@@ -54,8 +54,7 @@ Public Class FITranslator
         retVal.OriginalValues.Add("FI_Nr", value.FI_Nr)
 
         If value.FIVendorInfoList IsNot Nothing Then
-            Dim theVendorList() As cFIVendorInfo = service.Translate(Of cFIVendorInfo())(value.FIVendorInfoList)
-            retVal.cFIVendorInfoList = New ClientList(Of cFIVendorInfo)(theVendorList)
+            retVal.cFIVendorInfoList = New ClientList(Of cFIVendorInfo)(service.Translate(Of cFIVendorInfo())(value.FIVendorInfoList))
         End If
         If value.FIParticipantInfo IsNot Nothing Then
             retVal.cFIParticipantInfo = service.Translate(Of cFIParticipantInfo)(value.FIParticipantInfo)

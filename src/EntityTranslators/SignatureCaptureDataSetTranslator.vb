@@ -89,11 +89,9 @@ Public Class SignatureCaptureDataSetTranslator
         Dim retVal As New cSignatureCaptureDataSetEntity() With {.cServiceMessages = New ClientList(Of String)(value.ServiceMessages)}
 
 
-        Dim theSignatureImageList() As cSignatureImage = service.Translate(Of cSignatureImage())(value.SignatureImageList)
-        retVal.cSignatureImageList = New ClientList(Of cSignatureImage)(theSignatureImageList)
+        retVal.cSignatureImageList = New ClientList(Of cSignatureImage)(service.Translate(Of cSignatureImage())(value.SignatureImageList))
 
-        Dim theSignatureImageDeletedList() As cSignatureImage = service.Translate(Of cSignatureImage())(value.SignatureImageDeletedList)
-        retVal.cSignatureImageDeletedList = New ClientList(Of cSignatureImage)(theSignatureImageDeletedList)
+        retVal.cSignatureImageDeletedList = New ClientList(Of cSignatureImage)(service.Translate(Of cSignatureImage())(value.SignatureImageDeletedList))
 
 
         Return retVal
