@@ -11,10 +11,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
     Inherits ClinicServicePresenter(Of IFoodBenefitsFIView)
     Public Function AddNewFIsForParticipant(ByRef part As cParticipant, ByVal firstUseDt As DateTime, ByRef monthsConsidered As List(Of DateTime), _
                              ByRef alerts As List(Of Alert), ByVal selectedOverride As Boolean, ByVal selectedOriginal As Boolean) As ClientList(Of cFI)
-        Dim overrideDerivedFDTU As DateTime = Nothing
+        Dim lastUseDt As DateTime = Nothing
         Dim strFoodIssuanceCycle As String = FoodIssuanceCycle
 
-        AdjustUseDates(part, strFoodIssuanceCycle, firstUseDt, overrideDerivedFDTU, True)
+        AdjustUseDates(part, strFoodIssuanceCycle, firstUseDt, lastUseDt, True)
 
         Dim isExtendedBenefitPeriod As Boolean = False
         Dim origMonth As Integer = firstUseDt.Month
@@ -48,18 +48,18 @@ Partial Public Class FoodBenefitsFIViewPresenter
         Dim newFIs As New ClientList(Of cFI)
         Dim missingInvalidCFIWarningIsObserved As Boolean = False 'to make sure that warning should show once to user.
         Dim periodNo As Integer = 0
-        Dim lastFirstUseDate As Integer = 0
-        Dim latestCFI As cParticipantRX = Nothing
-        Dim addedFIsForOriginalUseDt As Boolean = False
+        Dim getsFICount As Integer = 0
+        Dim lastRx As cParticipantRX = Nothing
+        Dim pkgWithNoFoodBenefits As Boolean = False
         Dim missingInvalidCFIWarning As Boolean
 
         ' Picks the latest FI by first use date, with ties broken by creation date. This is
         ' Nothing when the participant has no FIs, and the VOC check is used instead.
-        Dim latestFISameMonth = (From issuance In part.cFIList).OrderByDescending(Function(x) x.FirstUseDtDate).ThenByDescending(Function(x) x.CreateDtDate).FirstOrDefault()
-        If latestFISameMonth IsNot Nothing Then
+        Dim latestFI = (From issuance In part.cFIList).OrderByDescending(Function(x) x.FirstUseDtDate).ThenByDescending(Function(x) x.CreateDtDate).FirstOrDefault()
+        If latestFI IsNot Nothing Then
             ' Check whether the FI was the regular type, whereby issuance spanned over 2 months.
-            Dim numOfSecondMonthsWithFI = (From Issuance In part.cFIList Where (Issuance.FirstUseDt.Value.Date = latestFISameMonth.FirstUseDtDate.Value.AddMonths(1).ToString) Select Issuance.FirstUseDt.Value.Date).Distinct.Count
-            Dim newFDTUTestDate = latestFISameMonth.FirstUseDtDate
+            Dim numOfSecondMonthsWithFI = (From Issuance In part.cFIList Where (Issuance.FirstUseDt.Value.Date = latestFI.FirstUseDtDate.Value.AddMonths(1).ToString) Select Issuance.FirstUseDt.Value.Date).Distinct.Count
+            Dim newFDTUTestDate = latestFI.FirstUseDtDate
             Dim derivedFDTU As DateTime = newFDTUTestDate
             ' Force the day based on the settings.
             derivedFDTU = derivedFDTU.AddDays(_derivedFamilyDayToUse - derivedFDTU.Day)
@@ -74,10 +74,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
             ' if latest fast is already same as current FDTU, give one month of food
             ' if current last derived fast is lesser than latest FI month in family, give another month of food.
             'Do not give food the very next month if the latest FI was issued just recently
-            If (currentFamilyDerivedFDTU.Date = latestFISameMonth.FirstUseDtDate OrElse currentFamilyDerivedFDTU.Date = derivedFDTU.Date _
+            If (currentFamilyDerivedFDTU.Date = latestFI.FirstUseDtDate OrElse currentFamilyDerivedFDTU.Date = derivedFDTU.Date _
                     OrElse _latestPrevIssuanceFDTU <= newFamilyLastDerivedFDTU) _
                     AndAlso noOfMonthsDiffInDate >= 1 _
-                    AndAlso System.DateTime.Today.Date > latestFISameMonth.CreateDt.Value.Date Then
+                    AndAlso System.DateTime.Today.Date > latestFI.CreateDt.Value.Date Then
                 noOfBenefitPeriods += 1
                 _hasFamilyGottenExtraMonth = True
             ElseIf noOfMonthsDiffInDate > noOfBenefitPeriods AndAlso strCurrentFoodIssuanceCycle <> "N" Then
@@ -105,13 +105,13 @@ Partial Public Class FoodBenefitsFIViewPresenter
         End If
 
         Do While periodNo < noOfBenefitPeriods
-            AddFIsFor1Period(part, newFIs, firstUseDt, overrideDerivedFDTU, monthsConsidered, missingInvalidCFIWarning, lastFirstUseDate, addedFIsForOriginalUseDt, latestCFI, alerts, selectedOverride, selectedOriginal)
+            AddFIsFor1Period(part, newFIs, firstUseDt, lastUseDt, monthsConsidered, missingInvalidCFIWarning, getsFICount, pkgWithNoFoodBenefits, lastRx, alerts, selectedOverride, selectedOriginal)
             periodNo += 1
             If missingInvalidCFIWarning Then
                 missingInvalidCFIWarningIsObserved = True
             End If
             ' Recomputes the use dates before the next period, this time passing False.
-            AdjustUseDates(part, strFoodIssuanceCycle, firstUseDt, overrideDerivedFDTU, False)
+            AdjustUseDates(part, strFoodIssuanceCycle, firstUseDt, lastUseDt, False)
         Loop
 
         ' Warnings are collected across all periods so they are raised only once.
