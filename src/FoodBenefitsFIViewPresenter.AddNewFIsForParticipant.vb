@@ -59,8 +59,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
         If latestFI IsNot Nothing Then
             ' Check whether the FI was the regular type, whereby issuance spanned over 2 months.
             Dim numOfSecondMonthsWithFI = (From Issuance In part.cFIList Where (Issuance.FirstUseDt.Value.Date = latestFI.FirstUseDtDate.Value.AddMonths(1).ToString) Select Issuance.FirstUseDt.Value.Date).Distinct.Count
-            Dim newFDTUTestDate = latestFI.FirstUseDtDate
-            Dim derivedFDTU As DateTime = newFDTUTestDate
+            Dim derivedFDTU As DateTime = latestFI.FirstUseDtDate
             ' Force the day based on the settings.
             derivedFDTU = derivedFDTU.AddDays(_derivedFamilyDayToUse - derivedFDTU.Day)
             Dim currentFamilyDerivedFDTU As DateTime = firstUseDt
