@@ -206,9 +206,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                 ' list, so removing from issuableFoodItems does not disturb its enumeration.
                 For Each itm As cFIFoodItem In fooditem2AddToFi
 
-                    ' The quantity goes through Convert.ToInt16, which throws OverflowException
-                    ' outside -32768 to 32767.
-                    Dim addItem As cFIFoodItem = New cFIFoodItem(itm, itm.FISeqNr, Convert.ToInt16(itm.ItemQt))
+                    Dim addItem As cFIFoodItem = New cFIFoodItem(itm, itm.FISeqNr, itm.ItemQt)
                     addItem.OddEvenCd = itm.OddEvenCd
 
                     addedFoodItems.Add(addItem)
@@ -462,7 +460,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                     newFI.FI_Nr = fi.ToString
 
                     'Is the fi food item list populated.
-                    newFI.SFI_ID = CType(pkgIssuedAmounts.Item(Convert.ToByte(fi)), Guid)
+                    newFI.SFI_ID = CType(pkgIssuedAmounts.Item(fi), Guid)
 
                     newFI.Cln_ID = CurrentBenefitFamily.CurrentFamilyClinic.Cln_ID
 
