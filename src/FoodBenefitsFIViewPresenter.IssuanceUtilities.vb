@@ -263,7 +263,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
         If PkgCriteria IsNot Nothing Then
             For Each FI As cFI In part.cFIList
                 ' Unsaved issuances are skipped, so only saved issuances can mark a reissue.
-                If DirectCast(FI, cWICBusinessObject).isNew = False Then
+                If FI.isNew = False Then
                     'Find the Issuance record and check if its Rx is different from what is being issued now.
                     'If it is different it is a reissue
                     If FI.FirstUseDtDate IsNot Nothing Then
@@ -334,7 +334,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
         Dim ContainerList As ClientList(Of cProdContainerReadOnly) = ProductContainers
 
         For Each foodItem As cFIFoodItem In fiFoods
-            Dim qty As Int16 = CShort(foodItem.ItemQt)
+            Dim qty As Int16 = foodItem.ItemQt
             'Ignore food items w/ zero quantity per OTB-415
             If qty <= 0 Then Continue For
 
