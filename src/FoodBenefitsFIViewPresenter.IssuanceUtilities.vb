@@ -186,8 +186,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                 End If
             End If
         Else
-            Dim today_it_is As Date = Today.Date
-            Dim periodcert As cCertification = part.CertificationAsOf(today_it_is)
+            Dim periodcert As cCertification = part.CertificationAsOf(Today.Date)
             If Not periodcert Is Nothing Then
                 If part.CurrentCertificationStartDate IsNot Nothing Then
                     If part.CurrentCertificationStartDate.Value.Date > firstUseDt.Date Then
