@@ -196,9 +196,9 @@ Partial Public Class FoodBenefitsFIViewPresenter
                         ' The list is sorted ascending, so the match found here is the earliest
                         ' issuance starting on or before the period end.
                         fiList.SortList("FirstUseDt", ListSortDirection.Ascending)
-                        For Each cred As cFI In fiList
-                            If cred.FirstUseDt.Value.Date <= lastUseDt.Date Then
-                                firstCont = cred
+                        For Each fi As cFI In fiList
+                            If fi.FirstUseDt.Value.Date <= lastUseDt.Date Then
+                                firstCont = fi
                                 Exit For
                             End If
                         Next
@@ -210,10 +210,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
                                 Exit Sub
                             End If
                         Else
-                            For Each cred As cFI In fiList
-                                If cred.FirstUseDt.Value.Date >= firstUseDt.Date Then
-                                    If cred.LastUseDt.Value.Date <= lastUseDt.Date Then
-                                        CurrentlyIssued = cred
+                            For Each fi As cFI In fiList
+                                If fi.FirstUseDt.Value.Date >= firstUseDt.Date Then
+                                    If fi.LastUseDt.Value.Date <= lastUseDt.Date Then
+                                        CurrentlyIssued = fi
                                         Exit For
                                     End If
                                 End If
@@ -233,7 +233,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
     Private Function GetRx(ByRef part As cParticipant, _
                            ByVal firstUseDt As Date, ByVal lastUseDt As Date, ByRef pkgReissue As Boolean) As cParticipantRX
-        Dim PkgCriteria As cParticipantRX = Nothing
+        Dim applicableRx As cParticipantRX = Nothing
 
         'Find the most applicable current package
         For Each Rx As cParticipantRX In part.cParticipantRXList
@@ -248,10 +248,10 @@ Partial Public Class FoodBenefitsFIViewPresenter
                     ' The latest begin date wins, and on a tie the first Rx in list order is kept.
                     ' A candidate must have no end date, or an end date on or after the period
                     ' end.
-                    If PkgCriteria Is Nothing Then
-                        PkgCriteria = Rx
-                    ElseIf Rx.EffectiveBegDtAsSaved.CompareTo(PkgCriteria.EffectiveBegDtAsSaved) > 0 Then
-                        PkgCriteria = Rx
+                    If applicableRx Is Nothing Then
+                        applicableRx = Rx
+                    ElseIf Rx.EffectiveBegDtAsSaved.CompareTo(applicableRx.EffectiveBegDtAsSaved) > 0 Then
+                        applicableRx = Rx
                     End If
                 End If
             End If
@@ -259,7 +259,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
 
         Dim FIfdtu As Date?
-        If PkgCriteria IsNot Nothing Then
+        If applicableRx IsNot Nothing Then
             For Each FI As cFI In part.cFIList
                 ' Unsaved issuances are skipped, so only saved issuances can mark a reissue.
                 If FI.isNew = False Then
@@ -276,7 +276,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                     If FIfdtu IsNot Nothing Then
                         If FIfdtu.Value.Date >= firstUseDt.Date Then
                             If FIfdtu.Value.Date <= lastUseDt.Date Then
-                                If PkgCriteria.ID <> FI.PRX_ID.Value Then
+                                If applicableRx.ID <> FI.PRX_ID.Value Then
                                     ' pkgReissue is only ever set to True here, so the caller must
                                     ' start it as False.
                                     pkgReissue = True
@@ -290,7 +290,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
         End If
 
-        Return PkgCriteria
+        Return applicableRx
     End Function
 
     ''' <summary>
