@@ -14,7 +14,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
     Private Sub AddFIsFor1Period(ByRef part As cParticipant, ByRef newFIsForPart As ClientList(Of cFI), ByRef firstUseDt As DateTime, ByRef lastUseDt As DateTime, ByRef monthsConsidered As List(Of DateTime), ByRef getsFI As Boolean, ByRef getsFICount As Integer, ByRef pkgWithNoFoodBenefits As Boolean, ByRef lastRx As cParticipantRX, ByRef alerts As ClientList(Of Custom.Alert), ByVal selectedOverride As Boolean, ByVal selectedOriginal As Boolean)
 
-        Dim selectedAllSameFIFIEdwReissue As Boolean = False
+        Dim pkgReissue As Boolean = False
         Dim pkgIssuedAmounts As Hashtable = New Hashtable
         Dim PProDCReadOnly As TALMEBEX.FoodRuleController.Interface.BusinessEntities.cPProfileReadOnly = Nothing
         Dim PackageHasFoodBenefits As Boolean
@@ -62,7 +62,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
         If getsFI Then
 
-            rx = GetRx(part, firstUseDt, lastUseDt, selectedAllSameFIFIEdwReissue)
+            rx = GetRx(part, firstUseDt, lastUseDt, pkgReissue)
 
             If rx IsNot Nothing Then
 
@@ -102,7 +102,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                     issuanceProrationTyp = _foodBenefitsService.IssueReissueProration(part, firstUseDt, lastUseDt,
                                                                                       _issuanceVisible, _reissuanceVisible, _issuanceEnabled, _reissuanceEnabled, _
                                                                                       fipReissueD, _
-                                                                                      Me.ReIssueProrationAllowed, selectedAllSameFIFIEdwReissue, selectedOverride, selectedOriginal)
+                                                                                      Me.ReIssueProrationAllowed, pkgReissue, selectedOverride, selectedOriginal)
                     ' A non-zero proration type leaves fipReissueD at 0 only when no prorated
                     ' package applies, and then no FI is issued.
                     If issuanceProrationTyp <> 0 AndAlso fipReissueD = 0 Then
@@ -282,7 +282,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
                         foodItemIssued = False
                         For Each fi As cFI In FilteredFinosThisMonth
                             If fi.FISeqNr = fitm.FISeqNr Then
-                                If selectedAllSameFIFIEdwReissue Then
+                                If pkgReissue Then
                                     If fi.PRX_ID.Value = rx.ID Then
                                         foodItemIssued = True
                                     End If
@@ -467,8 +467,8 @@ Partial Public Class FoodBenefitsFIViewPresenter
                     newFI.ComplianceBuyIn = investigator
                     newFI.PRX_ID = rx.ID
                     newFI.PackageName = rx.Name
-                    newFI.ReissuedFIIn = selectedAllSameFIFIEdwReissue
-                    If selectedAllSameFIFIEdwReissue Then
+                    newFI.ReissuedFIIn = pkgReissue
+                    If pkgReissue Then
                         _anyReissue = True
                     End If
                     newFI.DirectShipIn = False
