@@ -90,7 +90,7 @@ Public Class MailedPopup
             lblBaseStatus.Text = errorMessage.PublicErrorCd.ToString + " " + errorMessage.PublicErrorDc
             ' Only a message box type above 16 leaves Close enabled; a null type or 16 and below
             ' disables it.
-            If (Not errorMessage.MessageBoxType Is Nothing AndAlso errorMessage.MessageBoxType.Value > 16) Then
+            If (Not errorMessage.MessageBoxType Is Nothing AndAlso errorMessage.MessageBoxType.Value > MessageBoxIcon.Error) Then
                 btnClose.Enabled = True
             Else
                 btnClose.Enabled = False

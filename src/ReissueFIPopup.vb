@@ -100,7 +100,7 @@ Public Class ReissueFIPopup
             If errorMessage.MessageBoxType.HasValue() Then 'sometimes, no pop-up
                 ' MessageBoxType values above 16 leave Print enabled; 16 or less, or no value,
                 ' disables it.
-                If errorMessage.MessageBoxType.Value > 16 Then
+                If errorMessage.MessageBoxType.Value > MessageBoxIcon.Error Then
                     btnPrint.Enabled = True
                 Else
                     btnPrint.Enabled = False

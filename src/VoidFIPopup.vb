@@ -147,7 +147,7 @@ Public Class VoidFIPopup
 
         If errorMessage.MessageBoxType.HasValue Then
             ' Only types above 16 leave Close enabled; a missing type or 16 or below disables it.
-            If errorMessage.MessageBoxType.Value > 16L Then
+            If errorMessage.MessageBoxType.Value > MessageBoxIcon.Error Then
                 btnClose.Enabled = True
                 Exit Sub
             End If
