@@ -155,7 +155,7 @@ Public Class FoodBenefitsFIView
 
 #End Region
 
-#Region "OnLoad, OnShownThe Old Fashioned Way!"
+#Region "OnLoad, OnShown: The Old Fashioned Way!"
 
     ''' <summary>
     ''' Set up the screen for the first time

@@ -174,12 +174,12 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
     <EventSubscription("VoidFIs", Thread:=ThreadOption.UserInterface)>
     Public Sub VoidFIs(ByVal sender As Object, ByVal e As System.EventArgs)
-        Dim hasLostStolen As Boolean = False
+        Dim hasVoidReason As Boolean = False
 
         For Each voidableFI As cFI In _voidableFIs
             ' Only a non-blank void reason counts. A reason of spaces is treated as none.
             If Not String.IsNullOrEmpty(voidableFI.VoidReasonCd) AndAlso voidableFI.VoidReasonCd.Trim <> String.Empty Then
-                hasLostStolen = True
+                hasVoidReason = True
 
                 Dim prx As Guid
                 If voidableFI.PRX_ID IsNot Nothing Then
@@ -198,7 +198,7 @@ Partial Public Class FoodBenefitsFIViewPresenter
 
         ' Saving and reloading happen only when at least one voidable FI has a reason. Otherwise
         ' this handler changes nothing.
-        If hasLostStolen = True Then
+        If hasVoidReason = True Then
             RemoveAllAddedFIs()
 
             _saveFamilyError = False
